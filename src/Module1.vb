@@ -5,7 +5,7 @@ Imports System.Threading
 Imports System.ComponentModel
 Imports System.Runtime.InteropServices
 
-Module Module1
+Public Module Module1
 
     Public Enum IconSize
         Small = 1
