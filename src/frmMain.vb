@@ -779,7 +779,7 @@ Public Class frmMain
         Icons.ImageSize = New Size(16, 16)
         Icons.ColorDepth = ColorDepth.Depth32Bit
         Icons.Images.Add(GetIcon(Shell32Path, 2, IconSize.Small))
-        Icons.Images.Add(GetIcon(Directory.GetParent(Environment.GetFolderPath(Environment.SpecialFolder.System)).FullName & "\Regedit.exe", 0, IconSize.Small))
+        Icons.Images.Add(GetIcon(Environment.GetFolderPath(Environment.SpecialFolder.Windows) & "\Regedit.exe", 0, IconSize.Small))
         Icons.Images.Add(GetIcon(Shell32Path, 31, IconSize.Small))
         Icons.Images.Add(GetIcon(Shell32Path, 32, IconSize.Small))
 
@@ -1109,7 +1109,7 @@ Public Class frmMain
         gr.DrawIcon(GetIcon(Shell32Path, 157, IconSize.Small), LL_Autoplay.Left - 20, LL_Autoplay.Top)
         gr.DrawIcon(GetIcon(Shell32Path, 109, IconSize.Small), LL_Disable.Left - 20, LL_Disable.Top)
         gr.DrawIcon(GetIcon(Environment.GetFolderPath(Environment.SpecialFolder.System) & "\Cleanmgr.exe", 0, IconSize.Small), LL_Autorun.Left - 20, LL_Autorun.Top)
-        gr.DrawIcon(GetIcon(Directory.GetParent(Environment.GetFolderPath(Environment.SpecialFolder.System)).FullName & "\Regedit.exe", 0, IconSize.Small), LL_Backup.Left - 20, LL_Backup.Top)
+        gr.DrawIcon(GetIcon(Environment.GetFolderPath(Environment.SpecialFolder.Windows) & "\Regedit.exe", 0, IconSize.Small), LL_Backup.Left - 20, LL_Backup.Top)
         gr.DrawIcon(GetIcon(Shell32Path, 221, IconSize.Small), LL_About.Left - 20, LL_About.Top)
     End Sub
 
@@ -1392,7 +1392,7 @@ Public Class frmMain
         Directory.CreateDirectory(Application.StartupPath & "\Backups")
         Dim Bachups() As String = IO.Directory.GetFiles(Application.StartupPath & "\Backups", "*.reg")
         Dim regeditpath As String = Environment.SystemDirectory
-        regeditpath = Directory.GetParent(regeditpath).FullName & "\regedit.exe"
+        regeditpath = Environment.GetFolderPath(Environment.SpecialFolder.Windows) & "\regedit.exe"
 
         Box_Backup.Items.Clear()
         For Each roo As String In Bachups

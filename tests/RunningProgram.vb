@@ -1,0 +1,143 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Text
+Imports System.Threading
+Imports Xunit
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+' Starts the real program the README's way (start.sh) on a registry folder of the test's own and
+' drives it on the X display with xdotool, as a user would. Each control is an X window named
+' after its text, so controls are found by their text.
+Public Class RunningProgram
+    Implements IDisposable
+
+    Public Shared ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
+    Public Shared ReadOnly ProgramFolder As String = Path.Combine(Root, "src", "bin", "Debug", "net48")
+    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "apr-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly app As Process
+    Private ReadOnly log As New StringBuilder
+
+    Public Sub New()
+        Directory.CreateDirectory(Path.Combine(Folder, "home"))
+        Dim info As ProcessStartInfo = Tool("bash", Path.Combine(Root, "start.sh"))
+        app = Process.Start(info)
+        AddHandler app.OutputDataReceived, AddressOf Logged
+        AddHandler app.ErrorDataReceived, AddressOf Logged
+        app.BeginOutputReadLine()
+        app.BeginErrorReadLine()
+        WaitFor("Autoplay Repair", 180)
+        Thread.Sleep(1500)
+    End Sub
+
+    ' A process with this test's registry folder, and the packages of the user who runs the tests.
+    Private Function Tool(ByVal program As String, ByVal arguments As String) As ProcessStartInfo
+        Dim info As New ProcessStartInfo(program, arguments)
+        info.UseShellExecute = False
+        info.RedirectStandardOutput = True
+        info.RedirectStandardError = True
+        info.EnvironmentVariables("NUGET_PACKAGES") = If(Environment.GetEnvironmentVariable("NUGET_PACKAGES"), Path.Combine(Environment.GetEnvironmentVariable("HOME"), ".nuget", "packages"))
+        info.EnvironmentVariables("DOTNET_CLI_HOME") = Environment.GetEnvironmentVariable("HOME")
+        info.EnvironmentVariables("HOME") = Path.Combine(Folder, "home")
+        info.EnvironmentVariables("MONO_REGISTRY_PATH") = Path.Combine(Folder, "machine")
+        Return info
+    End Function
+
+    Private Sub Logged(ByVal sender As Object, ByVal e As DataReceivedEventArgs)
+        SyncLock log
+            log.AppendLine(e.Data)
+        End SyncLock
+    End Sub
+
+    ' What the program and the stand-ins it ran have printed.
+    Public ReadOnly Property Output As String
+        Get
+            SyncLock log
+                Return log.ToString()
+            End SyncLock
+        End Get
+    End Property
+
+    Public Function WaitForOutput(ByVal text As String, Optional ByVal seconds As Integer = 20) As String
+        Dim deadline As Date = Date.Now.AddSeconds(seconds)
+        Do Until Output.Contains(text) OrElse Date.Now > deadline
+            Thread.Sleep(200)
+        Loop
+        Return Output
+    End Function
+
+    Public Shared Function Run(ByVal program As String, ByVal arguments As String) As String
+        Dim p As Process = Process.Start(New ProcessStartInfo(program, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim text As String = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        Return text
+    End Function
+
+    ' The visible X windows whose name is this text, or holds it where exact is False.
+    Public Function Find(ByVal name As String, Optional ByVal exact As Boolean = True) As String()
+        Dim pattern As New StringBuilder(If(exact, "^", ""))
+        For Each c As Char In name
+            If ".[]()*+?{}|^$\".IndexOf(c) >= 0 Then pattern.Append("\")
+            pattern.Append(c)
+        Next
+        Return Run("xdotool", "search --onlyvisible --name """ & pattern.Append(If(exact, "$", "")).ToString().Replace("""", "\""") & """").Split(New Char() {ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
+    End Function
+
+    Public Function WaitFor(ByVal name As String, Optional ByVal seconds As Integer = 20, Optional ByVal exact As Boolean = True) As String
+        Dim deadline As Date = Date.Now.AddSeconds(seconds)
+        Do
+            Dim found As String() = Find(name, exact)
+            If found.Length > 0 Then Return found(0)
+            Assert.False(app.HasExited, "The program ended:" & vbLf & Output)
+            Thread.Sleep(300)
+        Loop Until Date.Now > deadline
+        Assert.True(False, "No window '" & name & "' appeared:" & vbLf & Output)
+        Return Nothing
+    End Function
+
+    Public Sub WaitGone(ByVal name As String)
+        Dim deadline As Date = Date.Now.AddSeconds(20)
+        Do While Find(name).Length > 0
+            Assert.True(Date.Now < deadline, "The window '" & name & "' stayed.")
+            Thread.Sleep(300)
+        Loop
+    End Sub
+
+    ' Clicks the window with this text at x, y within it.
+    Public Sub Click(ByVal name As String, Optional ByVal x As Integer = 5, Optional ByVal y As Integer = 5, Optional ByVal button As Integer = 1, Optional ByVal clicks As Integer = 1)
+        Run("xdotool", "mousemove --window " & WaitFor(name) & " " & x & " " & y & " click --repeat " & clicks & " " & button)
+        Thread.Sleep(800)
+    End Sub
+
+    Public Sub Key(ByVal ParamArray keys As String())
+        Run("xdotool", "key --delay 150 " & String.Join(" ", keys))
+        Thread.Sleep(800)
+    End Sub
+
+    Public Sub Type(ByVal text As String)
+        Run("xdotool", "type --delay 30 """ & text.Replace("""", "\""") & """")
+        Thread.Sleep(500)
+    End Sub
+
+    ' Ends the program by Escape, which writes its registry changes to disk.
+    Public Sub Quit()
+        Key("Escape")
+        Assert.True(app.WaitForExit(20000), "Escape did not end the program.")
+    End Sub
+
+    ' The key and its subkeys as the regedit stand-in exports them, or "" where the key is missing.
+    Public Function Registry(ByVal key As String) As String
+        Dim file As String = Path.Combine(Folder, "export.reg")
+        Dim p As Process = Process.Start(Tool("mono", Path.Combine(Root, "stubs", "bin", "regedit.exe") & " /e """ & file & """ """ & key & """"))
+        p.WaitForExit()
+        If p.ExitCode <> 0 Then Return ""
+        Return System.IO.File.ReadAllText(file)
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not app.HasExited Then app.Kill()
+        app.WaitForExit()
+        Directory.Delete(Folder, True)
+    End Sub
+
+End Class
