@@ -268,7 +268,9 @@ Public Class frmMain
         Dim item As ListBoxExItem
 
         'Eventhandlers aus der Registry lesen
-        EventHandlerNames = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\AutoplayHandlers\EventHandlers\" & EventHandlerTYPEname & "\", True).GetValueNames()
+        Dim reg_eventhandlers As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\AutoplayHandlers\EventHandlers\" & EventHandlerTYPEname, True)
+        EventHandlerNames = reg_eventhandlers.GetValueNames()
+        reg_eventhandlers.Close()
 
         Box.BeginUpdate()
         Box.Items.Clear()
@@ -519,7 +521,7 @@ Public Class frmMain
 
     Sub Sendto(ByVal EventhandlerIndex As _EventHandlers, ByVal HandlerName As String)
         Dim EventHandlerTYPEname = GetHandlerTypeName(EventhandlerIndex)
-        Dim regkey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\AutoplayHandlers\EventHandlers\" & EventHandlerTYPEname & "\", True)
+        Dim regkey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\AutoplayHandlers\EventHandlers\" & EventHandlerTYPEname, True)
         regkey.SetValue(HandlerName, "")
     End Sub
 
@@ -669,7 +671,7 @@ Public Class frmMain
         Answ = MsgBox("Delete Autoplay Handler from this category?", MsgBoxStyle.YesNo + MsgBoxStyle.Exclamation, "Confirm deleting")
 
         If Answ = MsgBoxResult.Yes Then
-            Dim regkey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\AutoplayHandlers\EventHandlers\" & htname & "\", True)
+            Dim regkey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\AutoplayHandlers\EventHandlers\" & htname, True)
             regkey.DeleteValue(hname)
             GetAutoplayHandlers(cTab.SelectedIndex)
         End If

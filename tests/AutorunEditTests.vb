@@ -19,12 +19,14 @@ Public Class AutorunEditTests
         tag.regkey = RunKey
         tag.KeyName = keyName
         tag.Value = RunKey.GetValue(keyName)
+        ' The dialog is not shown: a window of the test process would take the display's keyboard
+        ' from the program that the other tests drive.
         Using frm As New frmModifyReg
             frm.Tag = tag
-            frm.Show()
             frm.Controls.Find("TextBox1", True)(0).Text = description
             frm.Controls.Find("TextBox2", True)(0).Text = path
-            CType(frm.Controls.Find("Button1", True)(0), Button).PerformClick()
+            Dim apply As Button = frm.Controls.Find("Button1", True)(0)
+            GetType(Button).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(apply, New Object() {EventArgs.Empty})
         End Using
     End Sub
 

@@ -26,7 +26,7 @@ Public Class RunningProgram
         AddHandler app.ErrorDataReceived, AddressOf Logged
         app.BeginOutputReadLine()
         app.BeginErrorReadLine()
-        WaitFor("Autoplay Repair", 180)
+        WaitFor("Autoplay Repair", 180, topLevel:=True)
         Thread.Sleep(1500)
     End Sub
 
@@ -67,26 +67,27 @@ Public Class RunningProgram
     End Function
 
     Public Shared Function Run(ByVal program As String, ByVal arguments As String) As String
-        Dim p As Process = Process.Start(New ProcessStartInfo(program, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim p As Process = Process.Start(New ProcessStartInfo(program, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+        p.StandardError.ReadToEndAsync()
         Dim text As String = p.StandardOutput.ReadToEnd()
         p.WaitForExit()
         Return text
     End Function
 
     ' The visible X windows whose name is this text, or holds it where exact is False.
-    Public Function Find(ByVal name As String, Optional ByVal exact As Boolean = True) As String()
+    Public Function Find(ByVal name As String, Optional ByVal exact As Boolean = True, Optional ByVal topLevel As Boolean = False) As String()
         Dim pattern As New StringBuilder(If(exact, "^", ""))
         For Each c As Char In name
             If ".[]()*+?{}|^$\".IndexOf(c) >= 0 Then pattern.Append("\")
             pattern.Append(c)
         Next
-        Return Run("xdotool", "search --onlyvisible --name """ & pattern.Append(If(exact, "$", "")).ToString().Replace("""", "\""") & """").Split(New Char() {ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
+        Return Run("xdotool", "search --onlyvisible " & If(topLevel, "--maxdepth 1 ", "") & "--name """ & pattern.Append(If(exact, "$", "")).ToString().Replace("""", "\""") & """").Split(New Char() {ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 
-    Public Function WaitFor(ByVal name As String, Optional ByVal seconds As Integer = 20, Optional ByVal exact As Boolean = True) As String
+    Public Function WaitFor(ByVal name As String, Optional ByVal seconds As Integer = 20, Optional ByVal exact As Boolean = True, Optional ByVal topLevel As Boolean = False) As String
         Dim deadline As Date = Date.Now.AddSeconds(seconds)
         Do
-            Dim found As String() = Find(name, exact)
+            Dim found As String() = Find(name, exact, topLevel)
             If found.Length > 0 Then Return found(0)
             Assert.False(app.HasExited, "The program ended:" & vbLf & Output)
             Thread.Sleep(300)
@@ -109,28 +110,54 @@ Public Class RunningProgram
         Thread.Sleep(800)
     End Sub
 
-    Public Sub Key(ByVal ParamArray keys As String())
+    ' Right-clicks the window with this text at x, y and clicks the context menu's item that lies
+    ' item pixels below the pointer, then the submenu's item that lies subitem pixels below that.
+    Public Sub Menu(ByVal name As String, ByVal x As Integer, ByVal y As Integer, ByVal item As Integer, Optional ByVal subitem As Integer = -1)
+        Click(name, x, y, 3)
+        Run("xdotool", "mousemove_relative 20 " & item & " click 1")
+        Thread.Sleep(800)
+        If subitem < 0 Then Return
+        Run("xdotool", "mousemove_relative 280 0")
+        Run("xdotool", "mousemove_relative 0 " & subitem & " click 1")
+        Thread.Sleep(800)
+    End Sub
+
+    ' Sends keys to the window under the pointer, in the top-level window with this text. Without a
+    ' window manager the keyboard goes where the pointer is only while the root window has it.
+    Public Sub Key(ByVal window As String, ByVal ParamArray keys As String())
+        WaitFor(window, topLevel:=True)
+        Run("xdotool", "windowfocus " & Run("xdotool", "search --maxdepth 0 --name """"").Trim())
         Run("xdotool", "key --delay 150 " & String.Join(" ", keys))
         Thread.Sleep(800)
     End Sub
 
-    Public Sub Type(ByVal text As String)
+    ' Types into the control that was clicked last, replacing its text.
+    Public Sub Type(ByVal window As String, ByVal text As String)
+        Key(window, "ctrl+a")
         Run("xdotool", "type --delay 30 """ & text.Replace("""", "\""") & """")
         Thread.Sleep(500)
     End Sub
 
-    ' Ends the program by Escape, which writes its registry changes to disk.
-    Public Sub Quit()
-        Key("Escape")
-        Assert.True(app.WaitForExit(20000), "Escape did not end the program.")
-    End Sub
+    ' Presses Escape once Mono has written the registry changes to disk (3 seconds after a change)
+    ' and tells whether the program ended. Under Mono without a window manager, the keyboard may no
+    ' longer reach the program once a dialog has closed; Dispose then ends it.
+    Public Function Quit() As Boolean
+        Thread.Sleep(4000)
+        Key("Autoplay Repair", "Escape")
+        Return app.WaitForExit(5000)
+    End Function
+
+    ' Runs the regedit stand-in on this test's registry.
+    Public Function Regedit(ByVal arguments As String) As Integer
+        Dim p As Process = Process.Start(Tool("mono", Path.Combine(Root, "stubs", "bin", "regedit.exe") & " " & arguments))
+        p.WaitForExit()
+        Return p.ExitCode
+    End Function
 
     ' The key and its subkeys as the regedit stand-in exports them, or "" where the key is missing.
     Public Function Registry(ByVal key As String) As String
         Dim file As String = Path.Combine(Folder, "export.reg")
-        Dim p As Process = Process.Start(Tool("mono", Path.Combine(Root, "stubs", "bin", "regedit.exe") & " /e """ & file & """ """ & key & """"))
-        p.WaitForExit()
-        If p.ExitCode <> 0 Then Return ""
+        If Regedit("/e """ & file & """ """ & key.TrimEnd("\"c) & """") <> 0 Then Return ""
         Return System.IO.File.ReadAllText(file)
     End Function
 

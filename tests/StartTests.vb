@@ -16,13 +16,13 @@ Public Class StartTests
             program.WaitFor("Microsoft 'Open folder' Autoplay Handler.")
             Dim seen As String = ""
             For i As Integer = 1 To 2
-                program.Key("Down")
+                program.Key("Autoplay Repair", "Down")
                 If program.Find("(Default Handler", False).Length > 0 Then seen &= "default "
                 If program.Find("Third party Autoplay Eventhandler").Length > 0 Then seen &= "third party "
             Next
             Assert.Contains("default", seen)
             Assert.Contains("third party", seen)
-            program.Quit()
+            Assert.True(program.Quit(), "Escape did not end the program.")
         End Using
     End Sub
 
