@@ -763,6 +763,7 @@ Public Class frmMain
 #Region "Autorun"
 
     Sub ReadAutorun()
+        For Each ParentNode As TreeNode In TV.Nodes : CType(ParentNode.Tag, _regkey_tag).regkey.Close() : Next
         Dim Icons As ImageList
         Dim reg_hklm_run As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True)
         Dim reg_hklm_runonce As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\RunOnce", True)

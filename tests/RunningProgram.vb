@@ -14,19 +14,23 @@ Public Class RunningProgram
 
     Public Shared ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
     Public Shared ReadOnly ProgramFolder As String = Path.Combine(Root, "src", "bin", "Debug", "net48")
-    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "apr-" & Guid.NewGuid().ToString("N"))
+    Public ReadOnly Folder As String
+    Private ReadOnly ownFolder As Boolean
     Private ReadOnly app As Process
     Private ReadOnly log As New StringBuilder
 
-    Public Sub New()
-        Directory.CreateDirectory(Path.Combine(Folder, "home"))
+    ' Starts the program on a new registry folder, or on the folder of an earlier start.
+    Public Sub New(Optional ByVal folder As String = Nothing)
+        ownFolder = folder Is Nothing
+        Me.Folder = If(folder, Path.Combine(Path.GetTempPath(), "apr-" & Guid.NewGuid().ToString("N")))
+        Directory.CreateDirectory(Path.Combine(Me.Folder, "home"))
         Dim info As ProcessStartInfo = Tool("bash", Path.Combine(Root, "start.sh"))
         app = Process.Start(info)
         AddHandler app.OutputDataReceived, AddressOf Logged
         AddHandler app.ErrorDataReceived, AddressOf Logged
         app.BeginOutputReadLine()
         app.BeginErrorReadLine()
-        WaitFor("Autoplay Repair", 180, topLevel:=True)
+        WaitFor("Autoplay Repair", 180, depth:=1)
         Thread.Sleep(1500)
     End Sub
 
@@ -75,19 +79,21 @@ Public Class RunningProgram
     End Function
 
     ' The visible X windows whose name is this text, or holds it where exact is False.
-    Public Function Find(ByVal name As String, Optional ByVal exact As Boolean = True, Optional ByVal topLevel As Boolean = False) As String()
+    ' depth limits the search to windows that many levels below the root: 1 for the top-level windows,
+    ' 3 for the panels of the main window.
+    Public Function Find(ByVal name As String, Optional ByVal exact As Boolean = True, Optional ByVal depth As Integer = 0) As String()
         Dim pattern As New StringBuilder(If(exact, "^", ""))
         For Each c As Char In name
             If ".[]()*+?{}|^$\".IndexOf(c) >= 0 Then pattern.Append("\")
             pattern.Append(c)
         Next
-        Return Run("xdotool", "search --onlyvisible " & If(topLevel, "--maxdepth 1 ", "") & "--name """ & pattern.Append(If(exact, "$", "")).ToString().Replace("""", "\""") & """").Split(New Char() {ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
+        Return Run("xdotool", "search --onlyvisible " & If(depth > 0, "--maxdepth " & depth & " ", "") & "--name """ & pattern.Append(If(exact, "$", "")).ToString().Replace("""", "\""") & """").Split(New Char() {ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 
-    Public Function WaitFor(ByVal name As String, Optional ByVal seconds As Integer = 20, Optional ByVal exact As Boolean = True, Optional ByVal topLevel As Boolean = False) As String
+    Public Function WaitFor(ByVal name As String, Optional ByVal seconds As Integer = 20, Optional ByVal exact As Boolean = True, Optional ByVal depth As Integer = 0) As String
         Dim deadline As Date = Date.Now.AddSeconds(seconds)
         Do
-            Dim found As String() = Find(name, exact, topLevel)
+            Dim found As String() = Find(name, exact, depth)
             If found.Length > 0 Then Return found(0)
             Assert.False(app.HasExited, "The program ended:" & vbLf & Output)
             Thread.Sleep(300)
@@ -105,15 +111,27 @@ Public Class RunningProgram
     End Sub
 
     ' Clicks the window with this text at x, y within it.
-    Public Sub Click(ByVal name As String, Optional ByVal x As Integer = 5, Optional ByVal y As Integer = 5, Optional ByVal button As Integer = 1, Optional ByVal clicks As Integer = 1)
-        Run("xdotool", "mousemove --window " & WaitFor(name) & " " & x & " " & y & " click --repeat " & clicks & " " & button)
+    Public Sub Click(ByVal name As String, Optional ByVal x As Integer = 5, Optional ByVal y As Integer = 5, Optional ByVal button As Integer = 1, Optional ByVal clicks As Integer = 1, Optional ByVal depth As Integer = 0, Optional ByVal exact As Boolean = True)
+        Run("xdotool", "mousemove --window " & WaitFor(name, exact:=exact, depth:=depth) & " " & x & " " & y & " click --repeat " & clicks & " " & button)
         Thread.Sleep(800)
+    End Sub
+
+    ' Drags with the left button from x, y to x, toY in the window with this text.
+    Public Sub Drag(ByVal name As String, ByVal x As Integer, ByVal y As Integer, ByVal toY As Integer, Optional ByVal depth As Integer = 0)
+        Dim window As String = WaitFor(name, depth:=depth)
+        Run("xdotool", "mousemove --window " & window & " " & x & " " & y & " mousedown 1")
+        For i As Integer = 1 To 8
+            Run("xdotool", "mousemove --window " & window & " " & x & " " & (y + (toY - y) * i \ 8))
+            Thread.Sleep(150)
+        Next
+        Run("xdotool", "mouseup 1")
+        Thread.Sleep(1500)
     End Sub
 
     ' Right-clicks the window with this text at x, y and clicks the context menu's item that lies
     ' item pixels below the pointer, then the submenu's item that lies subitem pixels below that.
-    Public Sub Menu(ByVal name As String, ByVal x As Integer, ByVal y As Integer, ByVal item As Integer, Optional ByVal subitem As Integer = -1)
-        Click(name, x, y, 3)
+    Public Sub Menu(ByVal name As String, ByVal x As Integer, ByVal y As Integer, ByVal item As Integer, Optional ByVal subitem As Integer = -1, Optional ByVal depth As Integer = 0)
+        Click(name, x, y, 3, depth:=depth)
         Run("xdotool", "mousemove_relative 20 " & item & " click 1")
         Thread.Sleep(800)
         If subitem < 0 Then Return
@@ -125,7 +143,7 @@ Public Class RunningProgram
     ' Sends keys to the window under the pointer, in the top-level window with this text. Without a
     ' window manager the keyboard goes where the pointer is only while the root window has it.
     Public Sub Key(ByVal window As String, ByVal ParamArray keys As String())
-        WaitFor(window, topLevel:=True)
+        WaitFor(window, depth:=1)
         Run("xdotool", "windowfocus " & Run("xdotool", "search --maxdepth 0 --name """"").Trim())
         Run("xdotool", "key --delay 150 " & String.Join(" ", keys))
         Thread.Sleep(800)
@@ -138,14 +156,19 @@ Public Class RunningProgram
         Thread.Sleep(500)
     End Sub
 
-    ' Presses Escape once Mono has written the registry changes to disk (3 seconds after a change)
-    ' and tells whether the program ended. Under Mono without a window manager, the keyboard may no
+    ' Presses Escape once Mono has written the registry changes to disk and tells whether the
+    ' program ended. Under Mono without a window manager, the keyboard may no
     ' longer reach the program once a dialog has closed; Dispose then ends it.
     Public Function Quit() As Boolean
-        Thread.Sleep(4000)
+        Settle()
         Key("Autoplay Repair", "Escape")
         Return app.WaitForExit(5000)
     End Function
+
+    ' Waits until Mono has written the program's registry changes to disk.
+    Public Sub Settle()
+        Thread.Sleep(4000)
+    End Sub
 
     ' Runs the regedit stand-in on this test's registry.
     Public Function Regedit(ByVal arguments As String) As Integer
@@ -164,7 +187,7 @@ Public Class RunningProgram
     Public Sub Dispose() Implements IDisposable.Dispose
         If Not app.HasExited Then app.Kill()
         app.WaitForExit()
-        Directory.Delete(Folder, True)
+        If ownFolder Then Directory.Delete(Folder, True)
     End Sub
 
 End Class

@@ -22,12 +22,14 @@ Module Program
                 Return 2
             Case "notepad"
                 Console.WriteLine("notepad: " & args(0))
-                Console.Write(File.ReadAllText(args(0)))
+                Console.WriteLine(File.ReadAllText(args(0)))
             Case "explorer"
                 Console.WriteLine("explorer: " & args(0))
-                For Each entry As String In Directory.GetFileSystemEntries(args(0))
-                    Console.WriteLine("  " & Path.GetFileName(entry))
-                Next
+                If Directory.Exists(args(0)) Then
+                    For Each entry As String In Directory.GetFileSystemEntries(args(0))
+                        Console.WriteLine("  " & Path.GetFileName(entry))
+                    Next
+                End If
             Case "updater"
                 Dim fields As String() = String.Join(" ", args).Split("*"c)
                 Console.WriteLine("Updater: " & fields(5) & " " & fields(8) & ", checking " & fields(1) & fields(2))
