@@ -1687,7 +1687,7 @@ Public Class frmMain
                     Filename_Suffix = "HKCU"
             End Select
 
-            FileName = Path.GetFileNameWithoutExtension(KeyName)
+            FileName = Path.GetFileNameWithoutExtension(KeyName.Replace("\", "/"))
 
             'A bisschen unsauber das alles, ich weiss...:)
             strArguments = strCommand & "Backups\" & Backup_DateTime & "_" & Filename_Suffix & "-" & FileName & Extension & KeyName
