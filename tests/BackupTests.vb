@@ -15,7 +15,7 @@ Public Class BackupTests
         Dim deadline As Date = Date.Now.AddSeconds(20)
         Dim names As String() = {}
         Do
-            If Directory.Exists(Backups) Then names = Array.ConvertAll(Directory.GetFiles(Backups, "*.reg"), Function(f) Path.GetFileName(f))
+            names = ListBackups()
             If names.Length >= count Then Exit Do
             Threading.Thread.Sleep(300)
         Loop Until Date.Now > deadline
@@ -25,33 +25,39 @@ Public Class BackupTests
         Return names
     End Function
 
+    Private Shared Function ListBackups() As String()
+        If Not Directory.Exists(Backups) Then Return New String() {}
+        Return Array.ConvertAll(Directory.GetFiles(Backups, "*.reg"), Function(f) Path.GetFileName(f))
+    End Function
+
     Private Shared Function NewProgram() As RunningProgram
         If Directory.Exists(Backups) Then Directory.Delete(Backups, True)
         Return New RunningProgram
     End Function
 
-    Private Shared Sub BackupHandlers(ByVal program As RunningProgram)
+    ' Backs up the handlers and gives the name of the backup that matches the pattern.
+    Private Shared Function BackupHandlers(ByVal program As RunningProgram, ByVal pattern As String) As String
         program.Click("Backup Handlers")
         program.Click("OK")
         BackupFiles(2)
-    End Sub
+        Return Path.GetFileName(Directory.GetFiles(Backups, pattern)(0))
+    End Function
 
     ' The item of the backup list that holds this file.
     Private Shared Function ItemOf(ByVal fileName As String) As Integer
-        Dim names As String() = Array.ConvertAll(Directory.GetFiles(Backups, "*.reg"), Function(f) Path.GetFileName(f))
-        Return 28 + 19 + 38 * Array.IndexOf(names, fileName)
+        Return 28 + 19 + 38 * Array.IndexOf(ListBackups(), fileName)
     End Function
 
     <Fact>
     Public Sub BackupHandlersExportsEventHandlersAndHandlers()
         Using program As RunningProgram = NewProgram()
-            BackupHandlers(program)
+            Dim handlersFile As String = BackupHandlers(program, "*_HKLM-handlers.reg")
             Dim names As String = String.Join(" ", BackupFiles(2)).ToLower()
             Assert.Contains("_hklm-eventhandlers.reg", names)
             Assert.Contains("_hklm-handlers.reg", names)
             Dim eventHandlersFile As String = Directory.GetFiles(Backups, "*eventhandlers.reg")(0)
             Assert.Contains("""MediaBoxPlayMusicOnArrival""=""""", File.ReadAllText(eventHandlersFile))
-            Assert.Contains("""Action""=""Play music""", File.ReadAllText(Directory.GetFiles(Backups, "*_HKLM-handlers.reg")(0)))
+            Assert.Contains("""Action""=""Play music""", File.ReadAllText(Path.Combine(Backups, handlersFile)))
         End Using
     End Sub
 
@@ -72,8 +78,7 @@ Public Class BackupTests
     <Fact>
     Public Sub RestoreAsksThenImportsTheBackup()
         Using program As RunningProgram = NewProgram()
-            BackupHandlers(program)
-            Dim backup As String = Path.GetFileName(Directory.GetFiles(Backups, "*eventhandlers.reg")(0))
+            Dim backup As String = BackupHandlers(program, "*eventhandlers.reg")
             program.Menu("Audio files", 60, 35 + 38, 100)
             program.Click("Yes")
             program.Settle()
@@ -94,8 +99,7 @@ Public Class BackupTests
     <Fact>
     Public Sub ViewOpenFolderAndDeleteTheBackup()
         Using program As RunningProgram = NewProgram()
-            BackupHandlers(program)
-            Dim backup As String = Path.GetFileName(Directory.GetFiles(Backups, "*_HKLM-handlers.reg")(0))
+            Dim backup As String = BackupHandlers(program, "*_HKLM-handlers.reg")
             program.Click("Restore Backup", 10, 8)
             program.Menu("Restore Backup", 60, ItemOf(backup), View, depth:=3)
             Assert.Contains("[HKEY_LOCAL_MACHINE", program.WaitForOutput("notepad: "))

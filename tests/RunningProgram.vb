@@ -14,6 +14,7 @@ Public Class RunningProgram
 
     Public Shared ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
     Public Shared ReadOnly ProgramFolder As String = Path.Combine(Root, "src", "bin", "Debug", "net48")
+    Shared ReadOnly RootWindow As String = Run("xdotool", "search --maxdepth 0 --name """"").Trim()
     Public ReadOnly Folder As String
     Private ReadOnly ownFolder As Boolean
     Private ReadOnly app As Process
@@ -144,7 +145,7 @@ Public Class RunningProgram
     ' window manager the keyboard goes where the pointer is only while the root window has it.
     Public Sub Key(ByVal window As String, ByVal ParamArray keys As String())
         WaitFor(window, depth:=1)
-        Run("xdotool", "windowfocus " & Run("xdotool", "search --maxdepth 0 --name """"").Trim())
+        Run("xdotool", "windowfocus " & RootWindow)
         Run("xdotool", "key --delay 150 " & String.Join(" ", keys))
         Thread.Sleep(800)
     End Sub
