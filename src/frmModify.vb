@@ -301,6 +301,8 @@ EndApp:
     Private t As New Threading.Thread(New Threading.ThreadStart(AddressOf LoadIcons))
 
     Public Sub LoadIcons()
+        ' The loader thread hands the work to the dialog's own thread, which alone may touch its controls.
+        If Me.InvokeRequired Then Me.Invoke(New MethodInvoker(AddressOf LoadIcons)) : Exit Sub
         Dim currenticon As Icon = Me.Icon
         Dim item As New ListViewItem
         Dim itemlist As ArrayList
