@@ -14,7 +14,7 @@ for name in libUser32.so libuser32.so libkernel32.so; do ln -sf libshell32.so "$
 for name in notepad.exe explorer.exe; do cp "$tools/regedit.exe" "$tools/$name"; done
 cp "$tools/regedit.exe" "$app/Updater.exe"
 chmod +x "$tools"/*.exe "$app/Updater.exe"
-export PATH="$tools:$PATH" MONO_IOMAP=all
+export PATH="$tools:$PATH" MONO_IOMAP=all FONTCONFIG_FILE="$root/stubs/fonts.conf"
 if ! find "${MONO_REGISTRY_PATH:-/etc/mono/registry}" -ipath '*/autoplayhandlers/eventhandlers' | grep -q . ||
    ! find "$HOME/.mono/registry" -ipath '*/policies/explorer' | grep -q .; then
   mono "$tools/regedit.exe" /s "$root/stubs/registry.reg"
