@@ -12,7 +12,7 @@ Public Class AboutTests
 
     ' The links' label lists Web site, Check for Updates and Feedback on its lines 2, 5 and 8.
     Private Shared Sub ClickLink(ByVal program As RunningProgram, ByVal line As Integer)
-        program.Click("Web site:", 30, 8 + 14 * (line - 1), exact:=False)
+        program.Click("Web site:", 30, 8 + 12 * (line - 1), exact:=False)
     End Sub
 
     <Fact>
@@ -52,12 +52,13 @@ Public Class AboutTests
         End Using
     End Sub
 
-    ' Feedback's line lies under the check box in Mono's layout, so only Web site is clicked.
     <Fact>
-    Public Sub WebSiteAnswersWithTheCodesOwnMessage()
+    Public Sub WebSiteAndFeedbackAnswerWithTheCodesOwnMessage()
         Using program As New RunningProgram
             program.Click("About", 10, 8)
             ClickLink(program, 2)
+            program.Click("OK")
+            ClickLink(program, 8)
             program.Click("OK")
         End Using
     End Sub

@@ -26,7 +26,8 @@ Public Class AutoplayManagerTests
         program.Click("Icon", 100, 30)
         program.Type(dialog, Path.Combine(RunningProgram.Root, "tests", "three.ico"))
         System.Threading.Thread.Sleep(3000)
-        program.Click("Icon", 72, 62 + 34 * index)
+        ' The list holds two icons to a column.
+        program.Click("Icon", 72 + 70 * (index \ 2), 55 + 35 * (index Mod 2))
     End Sub
 
     Private Shared Sub Fill(ByVal program As RunningProgram, ByVal dialog As String, ByVal label As String, ByVal text As String)
@@ -44,15 +45,15 @@ Public Class AutoplayManagerTests
     <Fact>
     Public Sub EachTabListsItsHandlersMSOpenFolderFirstAndF5Reloads()
         Using program As New RunningProgram
-            program.Click("Audio files", 144, -12)
-            program.Click("Images", 60, 35)
+            program.Click("Audio files", 235, -26)
+            program.Click("Blank disc", 60, 35)
             program.WaitFor("Microsoft 'Open folder' Autoplay Handler.")
-            SelectHandler(program, "Microsoft Autoplay Eventhandler.", "Images")
+            SelectHandler(program, "Microsoft Autoplay Eventhandler.", "Blank disc")
             Assert.Equal(0, program.Find(ThirdParty).Length)
-            File.WriteAllText(Path.Combine(program.Folder, "outside.reg"), "[" & EventHandlers & "ShowPicturesOnArrival]" & vbCrLf & """" & MediaBox & """=""""" & vbCrLf)
+            File.WriteAllText(Path.Combine(program.Folder, "outside.reg"), "[" & EventHandlers & "HandleCDBurningOnArrival]" & vbCrLf & """" & MediaBox & """=""""" & vbCrLf)
             program.Regedit("/s """ & Path.Combine(program.Folder, "outside.reg") & """")
             program.Key("Autoplay Repair", "F5")
-            SelectHandler(program, ThirdParty, "Images")
+            SelectHandler(program, ThirdParty, "Blank disc")
         End Using
     End Sub
 
@@ -125,7 +126,7 @@ Public Class AutoplayManagerTests
             Dim dialog As String = "Create new Autoplay Handler"
             Fill(program, dialog, "Action", "Open with player")
             Fill(program, dialog, "Provider", "Player")
-            program.Click("Application", 370, 8)
+            program.Click("Application", 290, 8)
             program.Click("File name:", 150, 10)
             program.Type("Open", app)
             program.Key("Open", "Return")
@@ -183,7 +184,7 @@ Public Class AutoplayManagerTests
         Using program As New RunningProgram
             Dim app As String = NewApplication(program)
             program.Click("Add Handler")
-            program.Click("Application", 370, 8)
+            program.Click("Application", 290, 8)
             program.Click("File name:", 150, 10)
             program.Type("Open", app)
             program.Key("Open", "Return")
