@@ -22,12 +22,6 @@ Public Class AutorunCleanupTests
         Return program
     End Function
 
-    Private Shared Sub ChooseFile(ByVal program As RunningProgram, ByVal file As String)
-        program.Click("File name:", 150, 10)
-        program.Type("Choose a file...", file)
-        program.Key("Choose a file...", "Return")
-    End Sub
-
     <Fact>
     Public Sub DisableAutoplayAppliesTheUncheckedDrivesAsAMaskAndDefaultClearsIt()
         Using program As New RunningProgram
@@ -66,12 +60,12 @@ Public Class AutorunCleanupTests
             File.WriteAllText(notes, "")
             program.Click(Panel, 80, Row(3), depth:=3)
             program.Key("Autoplay Repair", "Insert")
-            ChooseFile(program, notes)
+            program.ChooseFile("Choose a file...", notes)
             program.Click("No")
             program.Settle()
             Assert.Contains("""Notes""=""C:\\Tools\\notes.exe""", program.Registry(HkcuRun))
             program.Menu(Panel, 80, Row(3), AddNew, depth:=3)
-            ChooseFile(program, notes)
+            program.ChooseFile("Choose a file...", notes)
             program.Click("Yes")
             program.Quit()
             Assert.Contains("""Notes""=""" & notes & """", program.Registry(HkcuRun))

@@ -157,6 +157,13 @@ Public Class RunningProgram
         Thread.Sleep(500)
     End Sub
 
+    ' Picks this file in the file dialog with this title.
+    Public Sub ChooseFile(ByVal dialog As String, ByVal file As String)
+        Click("File name:", 150, 10)
+        Type(dialog, file)
+        Key(dialog, "Return")
+    End Sub
+
     ' Presses Escape once Mono has written the registry changes to disk and tells whether the
     ' program ended. Under Mono without a window manager, the keyboard may no
     ' longer reach the program once a dialog has closed; Dispose then ends it.
