@@ -12,7 +12,7 @@ Public Class AboutTests
 
     ' The links' label lists Web site, Check for Updates and Feedback on its lines 2, 5 and 8.
     Private Shared Sub ClickLink(ByVal program As RunningProgram, ByVal line As Integer)
-        program.Click("Web site:", 30, 8 + 12 * (line - 1), exact:=False)
+        program.Click("Web site:", 30, 8 + 13 * (line - 1), exact:=False)
     End Sub
 
     <Fact>

@@ -26,8 +26,7 @@ Public Class AutoplayManagerTests
         program.Click("Icon", 100, 30)
         program.Type(dialog, Path.Combine(RunningProgram.Root, "tests", "three.ico"))
         System.Threading.Thread.Sleep(3000)
-        ' The list holds two icons to a column.
-        program.Click("Icon", 72 + 70 * (index \ 2), 55 + 35 * (index Mod 2))
+        program.Click("Icon", 72, 62 + 34 * index)
     End Sub
 
     Private Shared Sub Fill(ByVal program As RunningProgram, ByVal dialog As String, ByVal label As String, ByVal text As String)
