@@ -10,7 +10,7 @@ Public Class StartTests
             For Each link As String In New String() {"Autoplay Manager", "Disable Autoplay", "Autorun Cleanup", "Restore Backup", "About"}
                 program.WaitFor(link)
             Next
-            Assert.Contains("checking http://downloads.example/apr/updates/apr_en.info", program.WaitForOutput("no update server is reachable"))
+            Assert.Contains("Updater: Autoplay Repair 1.0.0, checking http://downloads.example/apr/updates/apr_en.info", program.WaitForOutput("no update server is reachable"))
             ' MSOpenFolder comes first; below it the seeded default and the third party handler.
             program.Click("Audio files", 60, 35)
             program.WaitFor("Microsoft 'Open folder' Autoplay Handler.")
