@@ -821,6 +821,7 @@ Public Class frmMain
         Dim rt As _regkey_tag
         Dim AppFile As String
         Dim ChildNodes As New ArrayList
+        If section_regkey Is Nothing Then Exit Sub
 
         'Sektion
         rt = New _regkey_tag
@@ -1411,7 +1412,7 @@ Public Class frmMain
         Dim Answ As MsgBoxResult
         Answ = MsgBox("Restore " & Item.Text & "?", MsgBoxStyle.YesNo + MsgBoxStyle.Question)
         If Answ <> MsgBoxResult.Yes Then Exit Sub
-        Shell("regedit.exe /s  ""Backups\" & Item.Text & """", AppWinStyle.MinimizedFocus, False)
+        Shell("regedit.exe /s  """ & Item.Tag & """", AppWinStyle.MinimizedFocus, False)
     End Sub
 
     Sub ViewBackup()
@@ -1668,14 +1669,14 @@ Public Class frmMain
 
         Dim FileName As String
         Dim KeyName As String
-        Dim Extension As String = ".reg "
+        Dim Extension As String = ".reg"
 
         Dim Parentkey As String
         Directory.CreateDirectory(Application.StartupPath & "\Backups")
 
         For Each reg As Microsoft.Win32.RegistryKey In Keys
 
-            If reg.ValueCount = 0 And reg.SubKeyCount = 0 Then Continue For
+            If reg Is Nothing OrElse (reg.ValueCount = 0 And reg.SubKeyCount = 0) Then Continue For
 
             KeyName = reg.Name
             Parentkey = KeyName.Split("\").GetValue(0)
@@ -1690,8 +1691,8 @@ Public Class frmMain
             FileName = Path.GetFileNameWithoutExtension(KeyName.Replace("\", "/"))
 
             'A bisschen unsauber das alles, ich weiss...:)
-            strArguments = strCommand & "Backups\" & Backup_DateTime & "_" & Filename_Suffix & "-" & FileName & Extension & KeyName
-            Shell(strArguments, AppWinStyle.MinimizedFocus, False)
+            strArguments = strCommand & """" & Application.StartupPath & "\Backups\" & Backup_DateTime & "_" & Filename_Suffix & "-" & FileName & Extension & """ " & KeyName
+            Shell(strArguments, AppWinStyle.MinimizedFocus, True)
 
             reg.Close()
         Next

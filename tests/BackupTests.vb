@@ -64,6 +64,8 @@ Public Class BackupTests
     <Fact>
     Public Sub BackupAutorunsExportsTheSectionsThatHoldAnything()
         Using program As RunningProgram = NewProgram()
+            ' A section whose key is missing, here Run Once (HKLM), is left out.
+            Directory.Delete(Path.Combine(program.Folder, "machine", "LocalMachine", "software", "microsoft", "windows", "currentversion", "runonce"), True)
             program.Click("Autorun Cleanup", 10, 8)
             program.Click("Backup Autoruns")
             program.Click("OK")
