@@ -25,7 +25,7 @@ Public Class frmModifyReg
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim regkey_tag As _regkey_tag = Me.Tag
         Dim keyname As String = TextBox1.Text
-        Dim sKeyName As String = System.IO.Path.GetFileNameWithoutExtension(keyname)
+        Dim sKeyName As String = keyname
         regkey_tag = Me.Tag
         Dim regm As RegistryKey = regkey_tag.regkey
         ' An empty description leaves the registry unchanged and keeps the dialog open.
@@ -38,20 +38,21 @@ Public Class frmModifyReg
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        Dim dlg As New OpenFileDialog
-        With dlg
-            .CheckFileExists = True
-            .Filter = "Executables (*.exe)|*.exe|All files (*.*)|*.*"
-            .Multiselect = False
-            .Title = "Choose a file..."
-            .ShowDialog(Me)
-            Dim filename As String = .FileName
-            ' A cancelled dialog leaves FileName empty, so both boxes keep their text.
-            If filename = "" Then Exit Sub
-            ' The description is the file name without its extension, e.g. "C:\Tools\player.exe"
-            ' gives "player".
-            TextBox1.Text = System.IO.Path.GetFileNameWithoutExtension(filename)
-            TextBox2.Text = filename
-        End With
+        Using dlg As New OpenFileDialog
+            With dlg
+                .CheckFileExists = True
+                .Filter = "Executables (*.exe)|*.exe|All files (*.*)|*.*"
+                .Multiselect = False
+                .Title = "Choose a file..."
+                .ShowDialog(Me)
+                Dim filename As String = .FileName
+                ' A cancelled dialog leaves FileName empty, so both boxes keep their text.
+                If filename = "" Then Exit Sub
+                ' The description is the file name without its extension, e.g. "C:\Tools\player.exe"
+                ' gives "player".
+                TextBox1.Text = System.IO.Path.GetFileNameWithoutExtension(filename)
+                TextBox2.Text = filename
+            End With
+        End Using
     End Sub
 End Class

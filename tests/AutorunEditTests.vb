@@ -36,6 +36,9 @@ Public Class AutorunEditTests
         Apply("Player", "Media Player", "C:\Tools\mplayer.exe /tray")
         Assert.Null(RunKey.GetValue("Player"))
         Assert.Equal("C:\Tools\mplayer.exe /tray", RunKey.GetValue("Media Player"))
+        ' A description with a dot is kept whole.
+        Apply("Media Player", "Media Player 2.0", "C:\Tools\mplayer.exe /tray")
+        Assert.Equal("C:\Tools\mplayer.exe /tray", RunKey.GetValue("Media Player 2.0"))
         Assert.True(Directory.Exists(Environment.GetEnvironmentVariable("MONO_REGISTRY_PATH")))
     End Sub
 
