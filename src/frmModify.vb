@@ -143,13 +143,14 @@ Public Class frmModify
                         EnableIfMS(False)
                     End If
                     'this is for &Classes\
-                    str = CStr(Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\" & sInvokeProgID & "\shell\" & sInvokeVerb & "\command", True).GetValue("", ""))
+                    ' A space is appended so that a command of only the path matches too.
+                    str = CStr(Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\" & sInvokeProgID & "\shell\" & sInvokeVerb & "\command", True).GetValue("", "")) & " "
                     Dim counter As Integer
                     ' Takes the shortest prefix ending in a dot and three characters as the
                     ' executable, then moves one more character into it so a closing quote stays
                     ' with the path. For C:\App\run.exe "%L" the prefix of length 14 matches,
-                    ' giving C:\App\run.exe and "%L". Counter stops at Len - 1, so a command with
-                    ' nothing after the path never matches and both boxes keep their text.
+                    ' giving C:\App\run.exe and "%L". A command without such a path never matches
+                    ' and both boxes keep their text.
                     For counter = 0 To Len(str) - 1
                         'Scan character by character, test if part of the string forms the executable
                         chr = str.Substring(0, counter)
@@ -191,6 +192,7 @@ Public Class frmModify
         ' Returns True only when the ProgID has a CLSID subkey. Such handlers get application and
         ' arguments locked and never rewritten.
         Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\" & sInvokeProgID & "\CLSID\", True)
+        If Not key Is Nothing Then key.Close()
         If sInvokeProgID = "" Then Return False
         Return (Not key Is Nothing)
     End Function
@@ -278,7 +280,7 @@ EndApp:
         ' The dialog result is ignored. A cancelled dialog leaves FileName empty, so the current
         ' icon stays.
         diag.ShowDialog(Me)
-        ' Saved so LoadIcons can restore the path and index boxes when the chosen file holds no
+        ' Saved so LoadIcons can restore the icon file and index when the chosen file holds no
         ' icons.
         OldIconfile = IconFile
         Oldindex = IconIndex
@@ -338,6 +340,7 @@ EndApp:
             LV.EndUpdate()
             TextBox3.Text = OldIconfile
             TextBox4.Text = CStr(Oldindex)
+            If OldIconfile <> "" Then IconFile = OldIconfile : IconIndex = Oldindex
             MsgBox("No icons found in this file.", MsgBoxStyle.Information)
             Exit Sub
         End If
