@@ -36,8 +36,8 @@ Public Class ListBoxEx
         bmpSelected = Image.FromStream(bres)
     End Sub
     Protected Overrides Sub OnDrawItem(ByVal e As System.Windows.Forms.DrawItemEventArgs)
-        Dim tbgb As Brush = New SolidBrush(SystemColors.MenuText)
-        Dim tbgb2 As Brush = New SolidBrush(Color.Gray)
+        Dim tbgb As Brush = SystemBrushes.MenuText
+        Dim tbgb2 As Brush = Brushes.Gray
         Dim bxb As Brush = tbgb
         Dim e_left As Integer = e.Bounds.Left, _
             e_top As Integer = e.Bounds.Top, _
@@ -63,7 +63,7 @@ Public Class ListBoxEx
             g.DrawImage(Me.bmpSelected, e_left, e_top, clientRect_width, 38)
             fnt = fb : bxb = tbgb
         Else
-            g.FillRectangle(New SolidBrush(Color.White), e.Bounds)
+            g.FillRectangle(Brushes.White, e.Bounds)
         End If
         '' draw icon if it exists
         If itm.Icon IsNot Nothing Then g.DrawIcon(itm.Icon, e_left + 3, e_top + 3)
@@ -95,7 +95,7 @@ Public Class ListBoxEx
             g.DrawString(itm.Text2, fr, tbgb2, New RectangleF(e_left + 42, e_top + 7 + Me.Font.Height - 1 _
             , e_width - 42 - 2, Me.Font.Height))
         End If
-        bxb.Dispose()
+        If itm.DefaultItem Then tbgb2.Dispose()
     End Sub
     Protected Overrides Sub OnMeasureItem(ByVal e As System.Windows.Forms.MeasureItemEventArgs)
 
@@ -114,9 +114,9 @@ Public Class ListBoxEx
         If i < 0 Then Exit Sub
         Dim myitem As ListBoxExItem = Me.Items(i)
         If myitem.TextStringTooLong Then
-            ' The tooltip is only set when none is showing, so moving within the control does not
+            ' The tooltip is only set when it shows another text, so moving within the item does not
             ' reset it on every move.
-            If tp.GetToolTip(Me) = "" Then tp.SetToolTip(Me, myitem.Text + vbCrLf + myitem.Text2) : Exit Sub
+            If tp.GetToolTip(Me) <> myitem.Text + vbCrLf + myitem.Text2 Then tp.SetToolTip(Me, myitem.Text + vbCrLf + myitem.Text2) : Exit Sub
         Else
             ' Items that fit need no tooltip, so any shown one is removed.
             tp.RemoveAll()
