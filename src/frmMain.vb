@@ -633,9 +633,9 @@ Public Class frmMain
         CM.MenuItems(1).Enabled = Not Item.DefaultItem
         CM.MenuItems(1).Checked = Item.DefaultItem
 
-        For i As Integer = 0 To CM1.MenuItems.Count - 1
-            CM1.MenuItems(i).Enabled = True
-            CM1.MenuItems(i).Checked = False
+        For i As Integer = 0 To CM.MenuItems(3).MenuItems.Count - 1
+            CM.MenuItems(3).MenuItems(i).Enabled = True
+            CM.MenuItems(3).MenuItems(i).Checked = False
         Next
 
         'Menu cat
@@ -643,8 +643,8 @@ Public Class frmMain
             CM.MenuItems(3).Visible = False
         Else
             CM.MenuItems(3).Visible = True
-            CM1.MenuItems(cTab.SelectedIndex).Enabled = False
-            CM1.MenuItems(cTab.SelectedIndex).Checked = True
+            CM.MenuItems(3).MenuItems(cTab.SelectedIndex).Enabled = False
+            CM.MenuItems(3).MenuItems(cTab.SelectedIndex).Checked = True
         End If
 
 
@@ -740,8 +740,9 @@ Public Class frmMain
         Dim index As Integer = Box.SelectedIndex
 
         Try
-            Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\AutoplayHandlers\EventHandlersDefaultSelection\", True).SetValue(GetHandlerTypeName(cTab.SelectedIndex), SelItem.EventHandlerName)
+            Registry.CurrentUser.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\AutoplayHandlers\EventHandlersDefaultSelection\").SetValue(GetHandlerTypeName(cTab.SelectedIndex), SelItem.EventHandlerName)
         Catch ex As Exception
+            MsgBox("An unexcepted error has occured:" & vbNewLine & ex.Message, MsgBoxStyle.Critical)
         End Try
 
         GetAutoplayHandlers(cTab.SelectedIndex)
@@ -1212,7 +1213,7 @@ Public Class frmMain
     Sub ShowDescription(ByVal Text As String)
         For Each c As Control In Panel2.Controls
             If c.Name = "desc" Then
-                c.Text = Panel2.Tag
+                c.Text = Text
             End If
         Next
     End Sub
