@@ -131,10 +131,12 @@ Public Module Module1
         If size = Module1.IconSize.Large Then
             ret = CType(Icon.FromHandle(hIcon(0)).Clone, Icon)
             DestroyIcon(hIcon(0))
+            DestroyIcon(hIconSm(0))
             Return ret
         Else
             ret = CType(Icon.FromHandle(hIconSm(0)).Clone, Icon)
             DestroyIcon(hIconSm(0))
+            DestroyIcon(hIcon(0))
             Return ret
         End If
     End Function
@@ -169,7 +171,8 @@ Public Module Module1
                 param = 0
             End If
             res = SHGetFileInfo(arg, 0&, myFileInfo, Marshal.SizeOf(myFileInfo), SHGFI_ICON Or param)
-            Return Icon.FromHandle(myFileInfo.hIcon)
+            GetDefaultIcon = CType(Icon.FromHandle(myFileInfo.hIcon).Clone, Icon)
+            DestroyIcon(myFileInfo.hIcon)
         Catch ex As Exception
 
         End Try
@@ -301,7 +304,9 @@ Public Module Module1
         LinearBrush.SetSigmaBellShape(0.5, 1.0)
         g.FillRectangle(LinearBrush, GradianRect)
         If txt <> "" Then
-            g.DrawString(txt, New Font(frm.Font, FontStyle.Bold), New SolidBrush(Color.FromArgb(64, 64, 64)), MainTextRectangle, StringAlign)
+            Dim TextFont As New Font(frm.Font, FontStyle.Bold), TextBrush As New SolidBrush(Color.FromArgb(64, 64, 64))
+            g.DrawString(txt, TextFont, TextBrush, MainTextRectangle, StringAlign)
+            TextFont.Dispose() : TextBrush.Dispose()
         End If
         g.DrawLine(Pens.LightGray, 0, PanelHeight - 1, PanelWidth, PanelHeight - 1)
         LinearBrush.Dispose()
@@ -351,7 +356,9 @@ Public Module Module1
             g.DrawIcon(Icon, textmargin, CInt(PanelHeight / 2 - Icon.Height / 2))
             textmargin += 20
         End If
-        g.DrawString(Text, New Font(frm.Font, FontStyle.Bold), New SolidBrush(Color.FromArgb(50, 50, 50)), textmargin, PanelHeight / 2 - (frm.Font.Height / 2))
+        Dim TextFont As New Font(frm.Font, FontStyle.Bold), TextBrush As New SolidBrush(Color.FromArgb(50, 50, 50))
+        g.DrawString(Text, TextFont, TextBrush, textmargin, PanelHeight / 2 - (frm.Font.Height / 2))
+        TextFont.Dispose() : TextBrush.Dispose()
         PanelPath.Dispose()
         linearbrush.Dispose()
 
@@ -424,6 +431,7 @@ Public Module Module1
         path.Dispose()
         GradientWhiteBrush.Dispose()
         ShadowBrush.Dispose()
+        LenearBrush.Dispose()
 
     End Sub
 
