@@ -53,6 +53,19 @@ Public Class AutoplayManagerTests
             program.Regedit("/s """ & Path.Combine(program.Folder, "outside.reg") & """")
             program.Key("Autoplay Repair", "F5")
             SelectHandler(program, ThirdParty, "Blank disc")
+            ' A text too long for the list shows whole in a tooltip, also when the pointer goes
+            ' straight on from one such text to the next.
+            Dim tooLong As String = "A handler whose action is far too long to be shown whole in the list, number "
+            File.WriteAllText(Path.Combine(program.Folder, "long.reg"), "[" & EventHandlers & "PlayDVDMovieOnArrival]" & vbCrLf & """Long2""=""""" & vbCrLf & "[" & Handlers & "Long2]" & vbCrLf &
+                """Action""=""" & tooLong & "2""" & vbCrLf & "[" & Handlers & "MSPlayVideoFilesOnArrival]" & vbCrLf & """Action""=""" & tooLong & "1""" & vbCrLf)
+            program.Regedit("/s """ & Path.Combine(program.Folder, "long.reg") & """")
+            program.Click("Blank disc", 35, -10)
+            RunningProgram.Run("xdotool", "windowfocus " & program.WaitFor("Autoplay Repair", depth:=1))
+            RunningProgram.Run("xdotool", "mousemove --window " & program.WaitFor("DVD") & " 60 73")
+            program.WaitFor(tooLong, 10, False)
+            Dim other As Integer = If(program.Find(tooLong & "1", False).Length > 0, 2, 1)
+            RunningProgram.Run("xdotool", "mousemove --window " & program.WaitFor("DVD") & " 60 111")
+            program.WaitFor(tooLong & other, 10, False)
         End Using
     End Sub
 
@@ -114,6 +127,25 @@ Public Class AutoplayManagerTests
             program.WaitGone(dialog)
             program.Quit()
             Assert.Contains("""Action""=""Play music""", program.Registry(Handlers & MediaBox))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ModifyTakesACommandOfOnlyTheApplication()
+        Using program As New RunningProgram
+            Dim app As String = NewApplication(program)
+            File.WriteAllText(Path.Combine(program.Folder, "command.reg"), "[HKEY_LOCAL_MACHINE\SOFTWARE\Classes\MediaBox.Media\shell\play\command]" & vbCrLf & "@=""" & app & """" & vbCrLf)
+            program.Regedit("/s """ & Path.Combine(program.Folder, "command.reg") & """")
+            SelectHandler(program, ThirdParty)
+            program.Key("Autoplay Repair", "Return")
+            Dim dialog As String = "Modify Autoplay Handler"
+            Fill(program, dialog, "Action", "Play everything")
+            ChooseIcon(program, dialog, 1)
+            program.Click("Apply")
+            program.WaitGone(dialog)
+            program.Quit()
+            Assert.Contains("""Action""=""Play everything""", program.Registry(Handlers & MediaBox))
+            Assert.Contains("@=""" & app & """", program.Registry("HKEY_LOCAL_MACHINE\SOFTWARE\Classes\MediaBox.Media\shell\play\command"))
         End Using
     End Sub
 
