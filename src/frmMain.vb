@@ -273,6 +273,10 @@ Public Class frmMain
         reg_eventhandlers.Close()
 
         Box.BeginUpdate()
+        For Each OldItem As ListBoxExItem In Box.Items
+            If Not OldItem.regkey_HandlerKey Is Nothing Then OldItem.regkey_HandlerKey.Close()
+            If Not OldItem.regkey_DefaultHandler Is Nothing Then OldItem.regkey_DefaultHandler.Close()
+        Next
         Box.Items.Clear()
 
         For Each EventHandler As String In EventHandlerNames
