@@ -93,8 +93,8 @@ Public Class frmMain
         End With
         CM.MenuItems(3).MergeType = MenuMerge.Add
         CM.MenuItems(3).MergeMenu(CM1)
-        For i As Integer = 0 To CM1.MenuItems.Count - 1
-            CM1.MenuItems(i).RadioCheck = True
+        For i As Integer = 0 To CM.MenuItems(3).MenuItems.Count - 1
+            CM.MenuItems(3).MenuItems(i).RadioCheck = True
         Next
 
         With CM2.MenuItems
