@@ -381,7 +381,9 @@ Public Module Module1
 
         'draw a rectangle and the text
         g.FillRectangle(LenearBrush, frm.ClientRectangle)
-        g.DrawString(Text, frm.Font, New SolidBrush(Color.FromArgb(64, 64, 64)), 10, 10)
+        Dim TextBrush As New SolidBrush(Color.FromArgb(64, 64, 64))
+        g.DrawString(Text, frm.Font, TextBrush, 10, 10)
+        TextBrush.Dispose()
         LenearBrush.Dispose()
 
     End Sub
