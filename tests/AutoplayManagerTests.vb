@@ -61,10 +61,11 @@ Public Class AutoplayManagerTests
             program.Regedit("/s """ & Path.Combine(program.Folder, "long.reg") & """")
             program.Click("Blank disc", 35, -10)
             RunningProgram.Run("xdotool", "windowfocus " & program.WaitFor("Autoplay Repair", depth:=1))
-            RunningProgram.Run("xdotool", "mousemove --window " & program.WaitFor("DVD") & " 60 73")
+            Dim dvd As String = program.WaitFor("DVD")
+            RunningProgram.Run("xdotool", "mousemove --window " & dvd & " 60 73")
             program.WaitFor(tooLong, 10, False)
             Dim other As Integer = If(program.Find(tooLong & "1", False).Length > 0, 2, 1)
-            RunningProgram.Run("xdotool", "mousemove --window " & program.WaitFor("DVD") & " 60 111")
+            RunningProgram.Run("xdotool", "mousemove --window " & dvd & " 60 111")
             program.WaitFor(tooLong & other, 10, False)
         End Using
     End Sub
