@@ -113,9 +113,8 @@ Public Module Module1
     Public Function GetStringFromDLL(ByVal Filename As String, ByVal ID As Integer) As String
         Dim Buffer As New String(New Char, 255)
         Dim LibId As Integer
-        Dim Length As Integer
         LibId = LoadLibrary(Filename)
-        Length = LoadString(LibId, ID, Buffer, 255)
+        LoadString(LibId, ID, Buffer, 255)
         Return Buffer.Trim(Chr(0))
     End Function
 
@@ -129,12 +128,12 @@ Public Module Module1
         End If
         ExtractIconEx(File, Index, hIcon, hIconSm, 1)
         If size = Module1.IconSize.Large Then
-            ret = CType(Icon.FromHandle(hIcon(0)).Clone, Icon)
+            ret = Icon.FromHandle(hIcon(0)).Clone
             DestroyIcon(hIcon(0))
             DestroyIcon(hIconSm(0))
             Return ret
         Else
-            ret = CType(Icon.FromHandle(hIconSm(0)).Clone, Icon)
+            ret = Icon.FromHandle(hIconSm(0)).Clone
             DestroyIcon(hIconSm(0))
             DestroyIcon(hIcon(0))
             Return ret
@@ -160,18 +159,17 @@ Public Module Module1
         End Select
     End Function
 
-    Public Function GetDefaultIcon(ByVal arg As String, ByVal IconSize As Module1.IconSize) As System.Drawing.Icon
+    Public Function GetDefaultIcon(ByVal FilePath As String, ByVal IconSize As Module1.IconSize) As System.Drawing.Icon
         Try
-            Dim res As IntPtr
-            Dim param As String
+            Dim param As Integer
             Dim myFileInfo As New SHFILEINFO
             If IconSize = IconSize.Small Then
-                param = 1
+                param = SHGFI_SMALLICON
             Else
-                param = 0
+                param = SHGFI_LARGEICON
             End If
-            res = SHGetFileInfo(arg, 0&, myFileInfo, Marshal.SizeOf(myFileInfo), SHGFI_ICON Or param)
-            GetDefaultIcon = CType(Icon.FromHandle(myFileInfo.hIcon).Clone, Icon)
+            SHGetFileInfo(FilePath, 0&, myFileInfo, Marshal.SizeOf(myFileInfo), SHGFI_ICON Or param)
+            GetDefaultIcon = Icon.FromHandle(myFileInfo.hIcon).Clone
             DestroyIcon(myFileInfo.hIcon)
         Catch ex As Exception
 
@@ -260,7 +258,7 @@ Public Module Module1
 
     End Sub
 
-    Public Function DrawRoundRect(ByVal g As Graphics, ByVal p As Pen, ByVal x As Single, ByVal y As Single, ByVal width As Single, ByVal height As Single, ByVal radius As Single)
+    Public Sub DrawRoundRect(ByVal g As Graphics, ByVal p As Pen, ByVal x As Single, ByVal y As Single, ByVal width As Single, ByVal height As Single, ByVal radius As Single)
 
         Dim gp As New Drawing2D.GraphicsPath
         gp.AddLine(x + radius, y, x + width - (radius * 2), y)
@@ -275,9 +273,9 @@ Public Module Module1
         g.DrawPath(p, gp)
         gp.Dispose()
 
-    End Function
+    End Sub
 
-    Public Sub DrawPanelGardient(ByVal frm As Control, ByVal g As Graphics)
+    Public Sub DrawPanelGradient(ByVal frm As Control, ByVal g As Graphics)
 
         'The width and height of the Panel
         Dim PanelWidth, PanelHeight As Integer
@@ -288,21 +286,20 @@ Public Module Module1
 
         'drawing the main background
         'now with gradien
-        Dim GradianRect As New Rectangle(0, 0, PanelWidth, PanelHeight)
+        Dim GradientRect As New Rectangle(0, 0, PanelWidth, PanelHeight)
         Dim ColorTopLeft As Color = Color.FromArgb(201, 216, 245)
         Dim ColorBottomRight As Color = Color.White
 
         'drawing the main Text
-        Dim StringMargin As Integer = 10
         Dim txt As String = frm.Tag
         Dim LinearBrush As Drawing2D.LinearGradientBrush
         Dim StringAlign As New StringFormat
         Dim MainTextRectangle As RectangleF
         StringAlign.Alignment = StringAlignment.Center
         MainTextRectangle = New RectangleF(0, frm.Height / 2 - (frm.Font.Height / 2), PanelWidth, frm.Font.Height)
-        LinearBrush = New Drawing2D.LinearGradientBrush(GradianRect, ColorTopLeft, ColorBottomRight, Drawing2D.LinearGradientMode.Horizontal)
+        LinearBrush = New Drawing2D.LinearGradientBrush(GradientRect, ColorTopLeft, ColorBottomRight, Drawing2D.LinearGradientMode.Horizontal)
         LinearBrush.SetSigmaBellShape(0.5, 1.0)
-        g.FillRectangle(LinearBrush, GradianRect)
+        g.FillRectangle(LinearBrush, GradientRect)
         If txt <> "" Then
             Dim TextFont As New Font(frm.Font, FontStyle.Bold), TextBrush As New SolidBrush(Color.FromArgb(64, 64, 64))
             g.DrawString(txt, TextFont, TextBrush, MainTextRectangle, StringAlign)
@@ -315,12 +312,6 @@ Public Module Module1
     End Sub
 
     Public Sub DrawPanelRectangle(ByVal frm As Control, ByVal g As Graphics)
-
-        Dim PanelWidth, PanelHeight As Integer
-        With frm
-            PanelWidth = .ClientRectangle.Width
-            PanelHeight = .ClientRectangle.Height
-        End With
 
         Dim Rectangle As New Rectangle(0, 0, frm.ClientRectangle.Width - 1, frm.ClientRectangle.Height - 1)
         Dim path As New Drawing2D.GraphicsPath
@@ -377,21 +368,20 @@ Public Module Module1
         Dim GradientRectangle As New Rectangle(0, 0, frm.ClientRectangle.Width, frm.ClientRectangle.Height)
         Dim Color1 As Color = Color.White
         Dim Color2 As Color = Color.FromArgb(234, 238, 255)
-        Dim LenearBrush = New Drawing2D.LinearGradientBrush(GradientRectangle, Color1, Color2, Drawing2D.LinearGradientMode.ForwardDiagonal)
+        Dim LinearBrush = New Drawing2D.LinearGradientBrush(GradientRectangle, Color1, Color2, Drawing2D.LinearGradientMode.ForwardDiagonal)
 
         'draw a rectangle and the text
-        g.FillRectangle(LenearBrush, frm.ClientRectangle)
+        g.FillRectangle(LinearBrush, frm.ClientRectangle)
         Dim TextBrush As New SolidBrush(Color.FromArgb(64, 64, 64))
         g.DrawString(Text, frm.Font, TextBrush, 10, 10)
         TextBrush.Dispose()
-        LenearBrush.Dispose()
+        LinearBrush.Dispose()
 
     End Sub
 
     Public Sub DrawVisualFrame(ByVal frm As Control, ByVal g As Graphics)
 
         'Declaration for the mainflow
-        Dim mypanel_x As Integer = 0
         Dim PanelWidth, PanelHeight As Integer
         With frm
             PanelWidth = .ClientRectangle.Width
@@ -402,18 +392,18 @@ Public Module Module1
         Dim GradientRectangle As New Rectangle(0, 0, frm.ClientRectangle.Width, frm.ClientRectangle.Height)
         Dim Color1 As Color = Color.FromArgb(98, 160, 232)
         Dim Color2 As Color = Color.FromArgb(83, 115, 191)
-        Dim LenearBrush As New Drawing2D.LinearGradientBrush(GradientRectangle, Color1, Color2, Drawing2D.LinearGradientMode.Vertical)
-        g.FillRectangle(LenearBrush, frm.ClientRectangle)
-        Dim GradientWhiteBrush As SolidBrush = New SolidBrush(Color.White)
+        Dim LinearBrush As New Drawing2D.LinearGradientBrush(GradientRectangle, Color1, Color2, Drawing2D.LinearGradientMode.Vertical)
+        g.FillRectangle(LinearBrush, frm.ClientRectangle)
+        Dim WhiteBrush As SolidBrush = New SolidBrush(Color.White)
 
         'draw the frame a small frame around your content
         'make it a litte smaller and put it in the middle
         Dim path As New Drawing2D.GraphicsPath
         path.AddArc(10, 10, 10, 10, 185, 80)
         path.AddArc(PanelWidth - 21, 10, 10, 10, 270, 90)
-        path.AddArc(PanelWidth - 21, PanelHeight - 20 - mypanel_x, 10, 10, 0, 90)
-        path.AddArc(10, PanelHeight - 20 - mypanel_x, 10, 10, 95, 90)
-        g.FillPath(GradientWhiteBrush, path)
+        path.AddArc(PanelWidth - 21, PanelHeight - 20, 10, 10, 0, 90)
+        path.AddArc(10, PanelHeight - 20, 10, 10, 95, 90)
+        g.FillPath(WhiteBrush, path)
 
         'give the panelframe a litte gradient shadow
         Color1 = Color.FromArgb(205, 215, 255)
@@ -424,16 +414,16 @@ Public Module Module1
         Dim path2 As New Drawing2D.GraphicsPath
         path2.AddArc(11, 11, 10, 10, 185, 80)
         path2.AddArc(PanelWidth - 22, 11, 10, 10, 270, 90)
-        path2.AddArc(PanelWidth - 22, PanelHeight - 21 - mypanel_x, 10, 10, 0, 90)
-        path2.AddArc(11, PanelHeight - 21 - mypanel_x, 8, 10, 95, 90)
+        path2.AddArc(PanelWidth - 22, PanelHeight - 21, 10, 10, 0, 90)
+        path2.AddArc(11, PanelHeight - 21, 8, 10, 95, 90)
         g.FillPath(ShadowBrush, path2)
 
         'Dispoing everthing and Cleaning up
         path2.Dispose()
         path.Dispose()
-        GradientWhiteBrush.Dispose()
+        WhiteBrush.Dispose()
         ShadowBrush.Dispose()
-        LenearBrush.Dispose()
+        LinearBrush.Dispose()
 
     End Sub
 
