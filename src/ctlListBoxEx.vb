@@ -21,8 +21,8 @@ Public Class ListBoxEx
             .ItemHeight = 38
             .SetStyle(ControlStyles.DoubleBuffer Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.ResizeRedraw, True)
         End With
-        Dim ass As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(System.Windows.Forms.Application.ExecutablePath)
-        Dim resnames As String() = ass.GetManifestResourceNames
+        Dim ExeAssembly As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(System.Windows.Forms.Application.ExecutablePath)
+        Dim resnames As String() = ExeAssembly.GetManifestResourceNames
         fr = New Font("Tahoma", 11, FontStyle.Regular, GraphicsUnit.World)
         Try
             fb = New Font(fr, FontStyle.Bold)
@@ -32,13 +32,13 @@ Public Class ListBoxEx
         ' The selection background must be embedded under exactly this resource name.
         Dim i As Integer = System.Array.IndexOf(resnames, "Autoplay_Repair.Select.png")
         Dim resname As String = resnames(i)
-        Dim bres As System.IO.Stream = ass.GetManifestResourceStream(resname)
-        bmpSelected = Image.FromStream(bres)
+        Dim ResourceStream As System.IO.Stream = ExeAssembly.GetManifestResourceStream(resname)
+        bmpSelected = Image.FromStream(ResourceStream)
     End Sub
     Protected Overrides Sub OnDrawItem(ByVal e As System.Windows.Forms.DrawItemEventArgs)
-        Dim tbgb As Brush = SystemBrushes.MenuText
-        Dim tbgb2 As Brush = Brushes.Gray
-        Dim bxb As Brush = tbgb
+        Dim MenuTextBrush As Brush = SystemBrushes.MenuText
+        Dim Text2Brush As Brush = Brushes.Gray
+        Dim TextBrush As Brush = MenuTextBrush
         Dim e_left As Integer = e.Bounds.Left, _
             e_top As Integer = e.Bounds.Top, _
             e_width As Integer = e.Bounds.Width, _
@@ -54,14 +54,14 @@ Public Class ListBoxEx
         Dim itm_text As String = itm.Text
         ' A default item draws both lines in its own colour and in bold.
         If itm.DefaultItem Then
-            bxb = New SolidBrush(itm.ItemColor)
-            tbgb2 = bxb : fnt = fb
+            TextBrush = New SolidBrush(itm.ItemColor)
+            Text2Brush = TextBrush : fnt = fb
         End If
 
         ' Selection overrides the default-item styling with bold text in the menu text colour.
         If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
-            g.DrawImage(Me.bmpSelected, e_left, e_top, clientRect_width, 38)
-            fnt = fb : bxb = tbgb
+            g.DrawImage(Me.bmpSelected, e_left, e_top, clientRect_width, Me.ItemHeight)
+            fnt = fb : TextBrush = MenuTextBrush
         Else
             g.FillRectangle(Brushes.White, e.Bounds)
         End If
@@ -85,17 +85,17 @@ Public Class ListBoxEx
         'texts
         If itm.Text2 = "" Then
             ' A single line is centred vertically in the item.
-            g.DrawString(itm_text, fnt, bxb, New RectangleF(e_left + 42, e_top + e_height / 2 - Me.Font.Height / 2 _
+            g.DrawString(itm_text, fnt, TextBrush, New RectangleF(e_left + 42, e_top + e_height / 2 - Me.Font.Height / 2 _
             , e_width - 42 - 2, Me.Font.Height))
             'Draw the second line of text
         Else
-            g.DrawString(itm_text, fnt, bxb, New RectangleF(e_left + 42, e_top + 6 _
+            g.DrawString(itm_text, fnt, TextBrush, New RectangleF(e_left + 42, e_top + 6 _
             , e_width - 42 - 2, Me.Font.Height))
             ' The second line sits one font height below the first.
-            g.DrawString(itm.Text2, fr, tbgb2, New RectangleF(e_left + 42, e_top + 7 + Me.Font.Height - 1 _
+            g.DrawString(itm.Text2, fr, Text2Brush, New RectangleF(e_left + 42, e_top + 7 + Me.Font.Height - 1 _
             , e_width - 42 - 2, Me.Font.Height))
         End If
-        If itm.DefaultItem Then tbgb2.Dispose()
+        If itm.DefaultItem Then Text2Brush.Dispose()
     End Sub
     Protected Overrides Sub OnMeasureItem(ByVal e As System.Windows.Forms.MeasureItemEventArgs)
 
