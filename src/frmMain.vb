@@ -134,7 +134,7 @@ Public Class frmMain
         Box_Backup.TabIndex = 0
         AddHandler Box_Backup.DoubleClick, AddressOf Box_Backup_OnDoubleClick
         AddHandler Box_Backup.MouseUp, AddressOf Box_Backup_OnMouseUp
-        AddHandler Box_Backup.KeyDown, AddressOf Box_Backup_OnKeyDownClick
+        AddHandler Box_Backup.KeyDown, AddressOf Box_Backup_OnKeyDown
 
         'NavigationsLabels
         AddHandler LL_Autoplay.MouseDown, AddressOf LL_Navigation_MouseDown
@@ -151,11 +151,11 @@ Public Class frmMain
 
 
         'Linklabels mit Data-Attribut füllen
-        LL_Autoplay.Links.Add(0, Len(LL_Autoplay.Text), 0)
-        LL_Disable.Links.Add(0, Len(LL_Disable.Text), 1)
-        LL_Autorun.Links.Add(0, Len(LL_Autorun.Text), 2)
-        LL_Backup.Links.Add(0, Len(LL_Backup.Text), 3)
-        LL_About.Links.Add(0, Len(LL_About.Text), 4)
+        LL_Autoplay.Links.Add(0, Len(LL_Autoplay.Text), _Panels.AutoplayHandler)
+        LL_Disable.Links.Add(0, Len(LL_Disable.Text), _Panels.DisableAutoplay)
+        LL_Autorun.Links.Add(0, Len(LL_Autorun.Text), _Panels.Autorun)
+        LL_Backup.Links.Add(0, Len(LL_Backup.Text), _Panels.RestoreBackup)
+        LL_About.Links.Add(0, Len(LL_About.Text), _Panels.About)
 
     End Sub
 
@@ -236,14 +236,14 @@ Public Class frmMain
         pos = InStr(File, ",")
         GetStringID = File.Substring(pos).Replace("-", "")
     End Function
-    Function GetPath(ByVal File As String) As String
+    Function GetResourceFileName(ByVal File As String) As String
         Dim pos As Integer
         Dim s As String
         pos = InStr(File, ",")
         s = File.Substring(0, pos - 1)
         s = s.Replace("@", "")
         s = Path.GetFileName(s)
-        GetPath = s
+        GetResourceFileName = s
     End Function
 
     Sub GetAutoplayHandlers(ByVal EventhandlerIndex As _EventHandlers)
@@ -251,7 +251,7 @@ Public Class frmMain
         Dim Action, DefaultIconFile As String
         Dim ActionText As String = "<Missing Action>"
         Dim MissingProvider As String = "<Missing Provider>"
-        Dim AutoplayDescription As String = "<Missing>"
+        Dim MissingIcon As String = "<Missing>"
         Dim Provider As String
         Dim ProviderString As String
         Dim path_shell32 As String = Environment.SystemDirectory & "\"
@@ -263,8 +263,8 @@ Public Class frmMain
 
         Dim EventHandlerNames As String()
         Dim reg_handlerkey As RegistryKey
-        Dim HandlerFiles As String()
-        Dim IconLocation As String
+        Dim IconParts As String()
+        Dim IconIndex As String
         Dim item As ListBoxExItem
 
         'Eventhandlers aus der Registry lesen
@@ -286,10 +286,10 @@ Public Class frmMain
             If Not reg_handlerkey Is Nothing Then
                 Action = reg_handlerkey.GetValue("Action", ActionText)
                 Provider = reg_handlerkey.GetValue("Provider", MissingProvider)
-                DefaultIconFile = reg_handlerkey.GetValue("DefaultIcon", AutoplayDescription)
+                DefaultIconFile = reg_handlerkey.GetValue("DefaultIcon", MissingIcon)
                 Try
                     If Provider Like "@*" Then
-                        ProviderString = path_shell32 & GetPath(Provider)
+                        ProviderString = path_shell32 & GetResourceFileName(Provider)
                         Provider = GetStringFromDLL(ProviderString, GetStringID(Provider))
                     End If
                 Catch ex As Exception
@@ -298,8 +298,8 @@ Public Class frmMain
                 End Try
                 Try
                     If Action Like "@*" Then
-                        Dim BBC As String = path_shell32 & GetPath(Action)
-                        Action = GetStringFromDLL(BBC, GetStringID(Action))
+                        Dim ActionString As String = path_shell32 & GetResourceFileName(Action)
+                        Action = GetStringFromDLL(ActionString, GetStringID(Action))
                     End If
                 Catch ex As Exception
                     MsgBox("Konnte String nicht auslesen aus:" & Action & vbNewLine & ex.Message)
@@ -309,33 +309,33 @@ Public Class frmMain
             Else
                 Action = ActionText
                 Provider = MissingProvider
-                DefaultIconFile = AutoplayDescription
+                DefaultIconFile = MissingIcon
             End If
 
-            If DefaultIconFile = AutoplayDescription Then
-                HandlerFiles = Array.CreateInstance(GetType(String), 2)
-                HandlerFiles(0) = Shell32Path
-                HandlerFiles(1) = -338
+            If DefaultIconFile = MissingIcon Then
+                IconParts = Array.CreateInstance(GetType(String), 2)
+                IconParts(0) = Shell32Path
+                IconParts(1) = -338
             Else
                 DefaultIconFile = DefaultIconFile.Replace("""", "")
-                HandlerFiles = DefaultIconFile.Split(",")
+                IconParts = DefaultIconFile.Split(",")
             End If
 
-            If HandlerFiles.Length = 1 Then
-                IconLocation = 0
+            If IconParts.Length = 1 Then
+                IconIndex = 0
             Else
-                IconLocation = HandlerFiles(1)
+                IconIndex = IconParts(1)
             End If
 
             '========== Create & save new ListBoxExItem ==========
-            item = New ListBoxExItem(Action, "", Nothing, GetIcon(HandlerFiles(0), IconLocation, IconSize.Large), Provider)
+            item = New ListBoxExItem(Action, "", Nothing, GetIcon(IconParts(0), IconIndex, IconSize.Large), Provider)
             With item
                 .EventHandlerName = EventHandler '"MSUsePhoto"
                 .regkey_HandlerKey = reg_handlerkey
                 .sAction = Action
                 .sProvider = Provider
-                .sIconFile = HandlerFiles(0)
-                .sIconIndex = IconLocation
+                .sIconFile = IconParts(0)
+                .sIconIndex = IconIndex
             End With
 
             '========== Default Item ==========
@@ -365,13 +365,13 @@ Public Class frmMain
         End If
     End Function
 
-    Function ShowMsgBox(ByVal regkey_ofHandler As RegistryKey, ByVal Title As String, ByVal CreateMode As Boolean)
+    Sub ShowModifyDialog(ByVal regkey_ofHandler As RegistryKey, ByVal Title As String, ByVal CreateMode As Boolean)
         Dim item As ListBoxExItem = Box.SelectedItem
-        Dim msgo As New frmModify
+        Dim dialog As New frmModify
         Dim pos As Integer = Box.SelectedIndex
 
         SelItem = item
-        With msgo
+        With dialog
             .CreateMode = CreateMode
             If CreateMode Then
                 SelItem = Nothing
@@ -381,14 +381,14 @@ Public Class frmMain
             End If
             .HandlerIndex = cTab.SelectedIndex
             .Text = Title
-            .Location = New Point(CInt(Me.Left + (Me.ClientRectangle.Width / 2 - msgo.Width / 2)), Me.Top + 20)
+            .Location = New Point(CInt(Me.Left + (Me.ClientRectangle.Width / 2 - dialog.Width / 2)), Me.Top + 20)
             .ShowDialog(Me)
         End With
 
 
         GetAutoplayHandlers(cTab.SelectedIndex)
         Box.SelectedIndex = pos
-    End Function
+    End Sub
 
 
     Sub LoadTab()
@@ -427,13 +427,13 @@ Public Class frmMain
                 s = Convert.ToByte(Not (lv.Items(i).Checked)) & s
             Next
 
-            Dim iniBinary As Integer = Convert.ToInt32(s, 2)
+            Dim DriveMask As Integer = Convert.ToInt32(s, 2)
 
             'convert binaryvalue to 2Bytearray
             Dim ba(3) As Byte
             Dim ms As New System.IO.MemoryStream()
             Dim bw As New System.IO.BinaryWriter(ms)
-            bw.Write(iniBinary)
+            bw.Write(DriveMask)
             ms.Seek(0, IO.SeekOrigin.Begin)
             ms.Read(ba, 0, ba.Length)
 
@@ -450,7 +450,7 @@ Public Class frmMain
     Sub ReadAutoplayEnabled()
 
         Dim DrivesWithHandler As ArrayList
-        Dim ItemCharBinary As Integer
+        Dim DriveIndex As Integer
         Dim Drives As String() = System.IO.Directory.GetLogicalDrives()
 
 
@@ -461,15 +461,15 @@ Public Class frmMain
 
         Dim item As ListViewItem
         Dim bytearray() As Byte
-        Dim hab As Collections.BitArray
+        Dim DriveBits As Collections.BitArray
         Dim keyvalues As String()
 
 
         Try
             'Welche Laufwerke haben einen Handler?
             For Each s As String In Drives
-                ItemCharBinary = Convert.ToByte(ascEncoding.GetBytes(LCase(s)).GetValue(0)) - 97
-                DrivesWithHandler.Add(ItemCharBinary)
+                DriveIndex = Convert.ToByte(ascEncoding.GetBytes(LCase(s)).GetValue(0)) - 97
+                DrivesWithHandler.Add(DriveIndex)
             Next
 
             'set Iconlist
@@ -510,10 +510,10 @@ Public Class frmMain
             bytearray = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Policies\Explorer").GetValue("NoDriveAutoRun", "")
 
             'convert binaryvalue to bitarray
-            hab = New Collections.BitArray(bytearray)
+            DriveBits = New Collections.BitArray(bytearray)
 
             For i As Integer = 0 To 25
-                lv.Items(i).Checked = Not hab(i)
+                lv.Items(i).Checked = Not DriveBits(i)
             Next
 
         Catch ex As Exception
@@ -576,22 +576,20 @@ Public Class frmMain
     Public Sub Box_OnKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
         If Box.SelectedItem Is Nothing Then Exit Sub
         Select Case e.KeyCode
-            Case e.KeyCode.Enter
+            Case Keys.Enter
                 Handler_Modify()
-            Case e.KeyCode.Insert
+            Case Keys.Insert
                 Handler_Add()
-            Case e.KeyCode.Delete
+            Case Keys.Delete
                 Handler_Delete()
-            Case e.KeyCode.Apps
+            Case Keys.Apps
                 CM.Show(Me, New Point(Box.Left + cTab.Left + 4, 48 + Box.Top))
         End Select
 
     End Sub
 
     Public Sub Box_OnMouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
-        Dim Item As ListBoxExItem = Box.SelectedItem
-
-        If Not e.Button = e.Button.Right Then Exit Sub
+        If Not e.Button = MouseButtons.Right Then Exit Sub
         CM.Show(Box, New Point(e.X, e.Y))
     End Sub
 
@@ -655,13 +653,13 @@ Public Class frmMain
     End Sub
 
     Sub Handler_Add()
-        Call ShowMsgBox(Nothing, "Create new Autoplay Handler", True)
+        Call ShowModifyDialog(Nothing, "Create new Autoplay Handler", True)
 
     End Sub
 
     Sub Handler_Modify()
         Dim Item As ListBoxExItem = Box.SelectedItem
-        Call ShowMsgBox(Item.regkey_HandlerKey, "Modify Autoplay Handler", False)
+        Call ShowModifyDialog(Item.regkey_HandlerKey, "Modify Autoplay Handler", False)
     End Sub
 
     Sub Handler_Delete()
@@ -708,7 +706,6 @@ Public Class frmMain
     Sub Handler_DeleteAll()
         Dim item As ListBoxExItem = Box.SelectedItem
         Dim HandlerName As String = item.EventHandlerName
-        Dim handlertype As _EventHandlers = cTab.SelectedIndex
         Dim Answ As MsgBoxResult
         Answ = MsgBox("Delete Autoplay Handler from ALL categories permanently?", MsgBoxStyle.YesNo + MsgBoxStyle.Exclamation, "Confirm deleting")
         If Answ <> MsgBoxResult.Yes Then Exit Sub
@@ -755,9 +752,9 @@ Public Class frmMain
 
     Private Sub frmMain_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Select Case e.KeyCode
-            Case e.KeyCode.Escape
+            Case Keys.Escape
                 End
-            Case e.KeyCode.F5
+            Case Keys.F5
                 GetAutoplayHandlers(cTab.SelectedIndex)
         End Select
     End Sub
@@ -960,7 +957,6 @@ Public Class frmMain
         Dim rt As _regkey_tag = TV.SelectedNode.Tag
         If rt.isParent Then Exit Sub
 
-        rt = TV.SelectedNode.Tag
         regkey = rt.regkey
         Dim Answ As MsgBoxResult = MsgBox("Delete '" & rt.KeyName & "' from this section permanently?", MsgBoxStyle.YesNo + MsgBoxStyle.Question)
         If Answ = MsgBoxResult.Yes Then
@@ -985,7 +981,7 @@ Public Class frmMain
         End If
     End Sub
 
-    Sub RegKey_DeleteALLSubKeys()
+    Sub RegKey_DeleteAllValues()
         If TV.SelectedNode Is Nothing Then
             MsgBox("Select a entry first.", MsgBoxStyle.Information)
             Exit Sub
@@ -1183,7 +1179,7 @@ Public Class frmMain
 
         'Details ein-/ausklappen
         Timer1.Enabled = False
-        x = 0
+        AnimationAngle = 0
         RemoveHandler Timer1.Tick, AddressOf PanelCollapse
         RemoveHandler Timer1.Tick, AddressOf PanelExpand
         If ExpandDetails Then
@@ -1230,7 +1226,7 @@ Public Class frmMain
 
         desc.Text = Panel2.Tag
         desc.Name = "desc"
-        AddHandler cmd_AddHandler.Click, AddressOf cmd_AddHandler_OnKlick
+        AddHandler cmd_AddHandler.Click, AddressOf cmd_AddHandler_OnClick
         AddHandler cmd_Backup.Click, AddressOf cmd_Backup_AUTOPLAY_OnClick
         cmd_AddHandler.FlatStyle = FlatStyle.System
         cmd_Backup.FlatStyle = FlatStyle.System
@@ -1394,19 +1390,18 @@ Public Class frmMain
     '=========================== BACKUP/Restore HANDLER ========================== 
 
 
-#Region "xxx"
+#Region "Restore Backup"
 
 
     Sub GetBackupFiles()
         Directory.CreateDirectory(Application.StartupPath & "\Backups")
-        Dim Bachups() As String = IO.Directory.GetFiles(Application.StartupPath & "\Backups", "*.reg")
-        Dim regeditpath As String = Environment.SystemDirectory
-        regeditpath = Environment.GetFolderPath(Environment.SpecialFolder.Windows) & "\regedit.exe"
+        Dim BackupFiles() As String = IO.Directory.GetFiles(Application.StartupPath & "\Backups", "*.reg")
+        Dim regeditpath As String = Environment.GetFolderPath(Environment.SpecialFolder.Windows) & "\regedit.exe"
 
         Box_Backup.Items.Clear()
-        For Each roo As String In Bachups
+        For Each BackupFile As String In BackupFiles
             'Backupdatei zu einer lv Klasse hinzufügen.
-            Box_Backup.Items.Add(New ListBoxExItem(Path.GetFileName(roo), roo, Nothing, GetIcon(regeditpath, 0, IconSize.Large), "Backup from " & File.GetCreationTime(roo)))
+            Box_Backup.Items.Add(New ListBoxExItem(Path.GetFileName(BackupFile), BackupFile, Nothing, GetIcon(regeditpath, 0, IconSize.Large), "Backup from " & File.GetCreationTime(BackupFile)))
         Next
     End Sub
 
@@ -1453,7 +1448,7 @@ Public Class frmMain
         Dim Item As ListBoxExItem = Box_Backup.SelectedItem
         If Item Is Nothing Then Exit Sub
 
-        If Not e.Button = e.Button.Right Then Exit Sub
+        If Not e.Button = MouseButtons.Right Then Exit Sub
 
         CM2.Show(Box_Backup, New Point(e.X, e.Y))
     End Sub
@@ -1462,14 +1457,14 @@ Public Class frmMain
         RestoreBackup()
     End Sub
 
-    Sub Box_Backup_OnKeyDownClick(ByVal sender As Object, ByVal e As KeyEventArgs)
+    Sub Box_Backup_OnKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
         If Box_Backup.SelectedItem Is Nothing Then Exit Sub
         Select Case e.KeyCode
-            Case e.KeyCode.Enter
+            Case Keys.Enter
                 RestoreBackup()
-            Case e.KeyCode.Delete
+            Case Keys.Delete
                 DeleteBackup()
-            Case e.KeyCode.F5
+            Case Keys.F5
                 GetBackupFiles()
         End Select
     End Sub
@@ -1496,7 +1491,7 @@ Public Class frmMain
 
 #Region "showproperties"
     Private Sub panel_head_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles panel_head.Paint
-        DrawPanelGardient(panel_head, e.Graphics)
+        DrawPanelGradient(panel_head, e.Graphics)
     End Sub
 
     Sub Thread_Start_ShowProperties()
@@ -1542,7 +1537,7 @@ Public Class frmMain
                     Prop_File = getappstring(value)
                     Thread_Start_ShowProperties()
                 Case 8 'clearall
-                    RegKey_DeleteALLSubKeys()
+                    RegKey_DeleteAllValues()
             End Select
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical)
@@ -1572,7 +1567,7 @@ Public Class frmMain
 #Region "Codeframework"
 
 
-    Dim x As Double = 0
+    Dim AnimationAngle As Double = 0
 
 
     '=================
@@ -1584,15 +1579,15 @@ Public Class frmMain
         If Panel2.Height = 0 Then Exit Sub
 
         If a <= 1 Then
-            a = Math.Sin(x)
-            x += 0.04908738521234052 ' In 64 Schritten einsmal Halbkreis
+            a = Math.Sin(AnimationAngle)
+            AnimationAngle += Math.PI / 64 ' In 64 Schritten einsmal Halbkreis
             Panel2.Height = 160 - (a * 160)
 
             If a > 0.99 Then
                 Panel2.Height = Nothing
                 Panel2.Controls.Clear()
                 a = 0
-                x = 0
+                AnimationAngle = 0
                 RemoveHandler Timer1.Tick, AddressOf PanelCollapse
                 Timer1.Stop()
 
@@ -1609,9 +1604,9 @@ Public Class frmMain
 
         If a <= 1 Then
 
-            a = Math.Sin(x)
+            a = Math.Sin(AnimationAngle)
 
-            x += 0.09817477042468103 ' In 32 Schritten einsmal Halbkreis
+            AnimationAngle += Math.PI / 32 ' In 32 Schritten einsmal Halbkreis
 
             Panel2.Height = a * 160
             Panel2.Refresh()
@@ -1619,7 +1614,7 @@ Public Class frmMain
 
             If a = 1 Then
                 a = 0
-                x = 0
+                AnimationAngle = 0
                 RemoveHandler Timer1.Tick, AddressOf PanelExpand
 
                 Timer1.Stop()
@@ -1634,7 +1629,7 @@ Public Class frmMain
 
 #Region "Backup/Restore section"
 
-    Sub cmd_AddHandler_OnKlick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Sub cmd_AddHandler_OnClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Handler_Add()
     End Sub
 
@@ -1716,11 +1711,11 @@ Public Class frmMain
 
 
     Sub Help_WriteFeedback()
-        Dim mailremail As String = "feedback@toolbox.example"
+        Dim MailAddress As String = "feedback@toolbox.example"
         Dim psubject As String = "Feedback Autoplay Repair " & Application.ProductVersion
 
         Try
-            Process.Start("mailto:" & mailremail & "?Subject=" & psubject)
+            Process.Start("mailto:" & MailAddress & "?Subject=" & psubject)
         Catch ex As System.Exception
             MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
