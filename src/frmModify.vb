@@ -35,7 +35,7 @@ Public Class frmModify
         text_provider = TextBox2.Text
         text_appANDargs = TextBox5.Text & " " & TextBox6.Text
         text_icon = IconFile
-        text_iconindex = CStr(IconIndex)
+        text_iconindex = IconIndex
     End Sub
 
     'The addition of a new entry follows this procedure:
@@ -66,7 +66,7 @@ Public Class frmModify
         regkey = Registry.LocalMachine.OpenSubKey(Handlerkeypath & InvokeVerb, True)
         regkey.SetValue("Action", TextBox1.Text)
         ' Stored as "file,index", for example C:\App\run.exe,3.
-        regkey.SetValue("DefaultIcon", IconFile & "," & CStr(IconIndex))
+        regkey.SetValue("DefaultIcon", IconFile & "," & IconIndex)
         regkey.SetValue("InvokeProgID", InvokeProgID)
         regkey.SetValue("InvokeVerb", CustomVerb)
         regkey.SetValue("Provider", TextBox2.Text)
@@ -114,37 +114,37 @@ Public Class frmModify
                 Exit Sub
             Else
                 'work with registry data
-                Dim currentAction As String = CStr(regkey.GetValue("Action", NULL_ACTION))
+                Dim currentAction As String = regkey.GetValue("Action", NULL_ACTION)
                 ' A value beginning with "@" is an indirect resource reference. The resolved text
                 ' from SelItem is shown, and the box is locked so Apply never writes it back.
                 If currentAction Like "@*" Then
                     TextBox1.Text = SelItem.sAction
                     TextBox1.ReadOnly = True
                 Else
-                    TextBox1.Text = CStr(regkey.GetValue("Action", NULL_ACTION))
+                    TextBox1.Text = regkey.GetValue("Action", NULL_ACTION)
                 End If
-                Dim CurrentProvider As String = CStr(regkey.GetValue("Provider", NULL_PROVIDER))
+                Dim CurrentProvider As String = regkey.GetValue("Provider", NULL_PROVIDER)
                 If CurrentProvider Like "@*" Then
                     TextBox2.Text = SelItem.sProvider
                     TextBox2.ReadOnly = True
                 Else
-                    TextBox2.Text = CStr(regkey.GetValue("Provider", NULL_PROVIDER))
+                    TextBox2.Text = regkey.GetValue("Provider", NULL_PROVIDER)
                 End If
                 'Icon
                 Me.IconFile = SelItem.sIconFile
                 Me.IconIndex = SelItem.sIconIndex
                 'App and parameters
-                Dim sInvokeProgID As String = CStr(regkey.GetValue("InvokeProgID", "<Missing>"))
-                Dim sInvokeVerb As String = CStr(regkey.GetValue("InvokeVerb", "<Missing>"))
+                Dim sInvokeProgID As String = regkey.GetValue("InvokeProgID", "<Missing>")
+                Dim sInvokeVerb As String = regkey.GetValue("InvokeVerb", "<Missing>")
                 Dim str As String
-                Dim chr As String
+                Dim part As String
                 Try
                     If IsCLSIDonly(sInvokeProgID) = True Then
                         EnableIfMS(False)
                     End If
                     'this is for &Classes\
                     ' A space is appended so that a command of only the path matches too.
-                    str = CStr(Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\" & sInvokeProgID & "\shell\" & sInvokeVerb & "\command", True).GetValue("", "")) & " "
+                    str = Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\" & sInvokeProgID & "\shell\" & sInvokeVerb & "\command", True).GetValue("", "") & " "
                     Dim counter As Integer
                     ' Takes the shortest prefix ending in a dot and three characters as the
                     ' executable, then moves one more character into it so a closing quote stays
@@ -153,8 +153,8 @@ Public Class frmModify
                     ' and both boxes keep their text.
                     For counter = 0 To Len(str) - 1
                         'Scan character by character, test if part of the string forms the executable
-                        chr = str.Substring(0, counter)
-                        If chr Like "*.???" Then
+                        part = str.Substring(0, counter)
+                        If part Like "*.???" Then
                             'has an executable
                             TextBox5.Text = (str.Substring(0, counter + 1)).Trim
                             TextBox6.Text = (str.Substring(counter + 1, Len(str) - counter - 1)).Trim
@@ -213,15 +213,14 @@ Public Class frmModify
         If CreateMode = True Then
             CreateNewEventhandler()
         Else
-            Dim Action As String = CStr(regkey.GetValue("Action", ""))
-            Dim strProvider As String = CStr(regkey.GetValue("Provider", ""))
+            Dim Action As String = regkey.GetValue("Action", "")
+            Dim strProvider As String = regkey.GetValue("Provider", "")
             'Icon
-            Dim file1 As String = IconFile
-            Dim idx1 As String = CStr(IconIndex)
+            Dim idx1 As String = IconIndex
             ' File and index are compared as one case-insensitive string, so the icon is written
             ' only when it changed.
-            If text_icon.ToLower & text_iconindex <> file1.ToLower & idx1 Then
-                If File.Exists(file1) Then regkey.SetValue("DefaultIcon", file1 & "," & idx1)
+            If text_icon.ToLower & text_iconindex <> IconFile.ToLower & idx1 Then
+                If File.Exists(IconFile) Then regkey.SetValue("DefaultIcon", IconFile & "," & idx1)
             End If
             Dim NewAction, NewProvider As String
             If TextBox1.ReadOnly = False Then
@@ -232,7 +231,7 @@ Public Class frmModify
                     If Not Action Like "@*" Then
                         regkey.SetValue("Action", NewAction)
                         ' The shell verb's default value under Classes mirrors the action text.
-                        Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\", True).CreateSubKey(CStr(regkey.GetValue("InvokeProgID", "") & "\shell\" & regkey.GetValue("InvokeVerb", ""))).SetValue("", NewAction)
+                        Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\", True).CreateSubKey(regkey.GetValue("InvokeProgID", "") & "\shell\" & regkey.GetValue("InvokeVerb", "")).SetValue("", NewAction)
                     End If
                 End If
             End If
@@ -247,22 +246,21 @@ Public Class frmModify
 
             'Application and parameters. Get or Set depending on Handler name
             'this is for &Classes\
-            Dim sInvokeProgID As String = CStr(regkey.GetValue("InvokeProgID", ""))
+            Dim sInvokeProgID As String = regkey.GetValue("InvokeProgID", "")
             Dim newappANDARGS As String = TextBox5.Text & " " & TextBox6.Text
             ' GoTo EndApp skips the rest of the application update. The comparison ignores case.
             If TextBox5.Text = "<Unknown>" OrElse text_appANDargs.ToLower = newappANDARGS.ToLower Then GoTo EndApp
             If IsCLSIDonly(sInvokeProgID) = True Then GoTo EndApp
-            'New Style Changes:
-            Dim CustomProgID As String = "AutoPlayCustomHandler_" & Format(Now, "yyyyMMddHHmmss")
+            Dim CustomVerb As String = "AutoPlayCustomHandler_" & Format(Now, "yyyyMMddHHmmss")
             ' Existing ProgID and verb are kept, and the defaults apply only when a value is
-            ' missing. CustomProgID serves only as the fallback verb.
-            Dim NewInvokeProgID As String = CStr(regkey.GetValue("InvokeProgID", "APR_MediaHandlers"))
-            Dim NewInvokeVerb As String = CStr(regkey.GetValue("InvokeVerb", CustomProgID))
+            ' missing. CustomVerb serves only as the fallback verb.
+            Dim NewInvokeProgID As String = regkey.GetValue("InvokeProgID", "APR_MediaHandlers")
+            Dim NewInvokeVerb As String = regkey.GetValue("InvokeVerb", CustomVerb)
             regkey.SetValue("InvokeProgID", NewInvokeProgID)
             regkey.SetValue("InvokeVerb", NewInvokeVerb)
             Registry.LocalMachine.CreateSubKey("SOFTWARE\Classes\" & NewInvokeProgID & "\shell\" & NewInvokeVerb & "\command")
             Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\" & NewInvokeProgID & "\shell\" & NewInvokeVerb & "\command", True).SetValue("", newappANDARGS)
-            Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\", True).CreateSubKey(CStr(regkey.GetValue("InvokeProgID", "") & "\shell\" & regkey.GetValue("InvokeVerb", ""))).SetValue("", TextBox1.Text)
+            Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\", True).CreateSubKey(regkey.GetValue("InvokeProgID", "") & "\shell\" & regkey.GetValue("InvokeVerb", "")).SetValue("", TextBox1.Text)
 EndApp:
         End If
         Me.Close()
@@ -292,15 +290,15 @@ EndApp:
     End Sub
 
     Public Sub threadloadicons()
-        t = New System.Threading.Thread(New Threading.ThreadStart(AddressOf LoadIcons))
-        t.Start()
+        IconLoader = New System.Threading.Thread(New Threading.ThreadStart(AddressOf LoadIcons))
+        IconLoader.Start()
     End Sub
 
     ''' <summary>
     ''' This initial thread is never started, so its Unstarted state lets the form close before any
     ''' icon loading.
     ''' </summary>
-    Private t As New Threading.Thread(New Threading.ThreadStart(AddressOf LoadIcons))
+    Private IconLoader As New Threading.Thread(New Threading.ThreadStart(AddressOf LoadIcons))
 
     Public Sub LoadIcons()
         ' The loader thread hands the work to the dialog's own thread, which alone may touch its controls.
@@ -315,7 +313,7 @@ EndApp:
         ilist.ImageSize = New Size(32, 32)
         EnableControls(False)
         TextBox3.Text = "Loading icons..."
-        TextBox4.Text = CStr(0)
+        TextBox4.Text = "0"
         LV.Items.Clear()
         LV.LargeImageList = ilist
         LV.SmallImageList = ilist
@@ -327,7 +325,7 @@ EndApp:
                 currenticon = GetIcon(IconFile, i, IconSize.Large)
                 ilist.Images.Add(currenticon)
                 item = New ListViewItem
-                item.Text = "Icon #" & CStr(i)
+                item.Text = "Icon #" & i
                 item.ImageIndex = i
                 itemlist.Add(item)
                 i = i + 1
@@ -339,17 +337,17 @@ EndApp:
             EnableControls(True)
             LV.EndUpdate()
             TextBox3.Text = OldIconfile
-            TextBox4.Text = CStr(Oldindex)
+            TextBox4.Text = Oldindex
             If OldIconfile <> "" Then IconFile = OldIconfile : IconIndex = Oldindex
             MsgBox("No icons found in this file.", MsgBoxStyle.Information)
             Exit Sub
         End If
-        LV.Items.AddRange(CType(itemlist.ToArray(GetType(ListViewItem)), ListViewItem()))
+        LV.Items.AddRange(itemlist.ToArray(GetType(ListViewItem)))
         LV.EndUpdate()
         ' Setting TextBox3 here raises TextChanged, which returns early because IconFile already
         ' matches.
         TextBox3.Text = IconFile
-        TextBox4.Text = CStr(IconIndex)
+        TextBox4.Text = IconIndex
         EnableControls(True)
     End Sub
 
@@ -365,7 +363,7 @@ EndApp:
         Dim lvitem As System.Windows.Forms.ListViewItem 'Define the List item variable
         lvitem = LV.SelectedItems(0) 'Tell it which item was clicked in the listview
         If lvitem Is Nothing Then Exit Sub
-        TextBox4.Text = CStr(lvitem.Index)
+        TextBox4.Text = lvitem.Index
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
@@ -446,7 +444,7 @@ EndApp:
     Private Sub frmModify_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
         ' Closing is refused while the current loader thread runs.
-        If t.ThreadState = Threading.ThreadState.Running Then MsgBox("Still loading icons...", MsgBoxStyle.Information) : e.Cancel = True
+        If IconLoader.ThreadState = Threading.ThreadState.Running Then MsgBox("Still loading icons...", MsgBoxStyle.Information) : e.Cancel = True
 
 
     End Sub
