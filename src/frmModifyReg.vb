@@ -25,14 +25,13 @@ Public Class frmModifyReg
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim regkey_tag As _regkey_tag = Me.Tag
         Dim keyname As String = TextBox1.Text
-        regkey_tag = Me.Tag
-        Dim regm As RegistryKey = regkey_tag.regkey
+        Dim regkey As RegistryKey = regkey_tag.regkey
         ' An empty description leaves the registry unchanged and keeps the dialog open.
         If keyname = "" Then Exit Sub
         ' The old value is deleted first so that a changed description renames the entry and
         ' leaves no copy under the old name.
-        regm.DeleteValue(regkey_tag.KeyName)
-        regm.SetValue(keyname, TextBox2.Text)
+        regkey.DeleteValue(regkey_tag.KeyName)
+        regkey.SetValue(keyname, TextBox2.Text)
         Me.Close()
     End Sub
 
